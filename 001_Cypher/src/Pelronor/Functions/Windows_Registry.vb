@@ -1,0 +1,41 @@
+Imports Microsoft.Win32
+
+Namespace Pelronor.Functions
+Public Class Windows_Registry
+
+#Region "Check Key Or Value"
+
+    ''' <summary>
+    ''' Looks only under HKEY_CURRENT_USER, and only at the direct subkeys of Loc. On Error Resume
+    ''' Next makes any failure, such as a missing Loc, continue with the next statement.
+    ''' </summary>
+    Public Shared Function KeyExists(ByVal Loc As String, ByVal SubKeyName As String) As Boolean
+        On Error Resume Next
+        Dim aryKeys() As String = Registry.CurrentUser.OpenSubKey(Loc).GetSubKeyNames
+        For Each strKey As String In aryKeys
+            If strKey = SubKeyName Then Return True
+        Next
+        Return False
+    End Function
+
+    Public Shared Function ValueExists(ByVal Loc As String, ByVal Val As String) As Boolean
+        On Error Resume Next
+        Dim aryKeys() As String = Registry.CurrentUser.OpenSubKey(Loc).GetValueNames
+        For Each strKey As String In aryKeys
+            If strKey = Val Then
+                ' A value that exists still reports False when its data compares equal to Nothing,
+                ' that is, to its type's default.
+                If Registry.CurrentUser.OpenSubKey(Loc).GetValue(Val, Nothing) = Nothing Then
+                    Return False
+                Else
+                    Return True
+                End If
+            End If
+        Next
+        Return False
+    End Function
+
+#End Region
+
+End Class
+End Namespace

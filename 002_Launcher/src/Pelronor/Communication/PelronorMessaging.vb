@@ -1,0 +1,114 @@
+Imports Microsoft.Win32
+Namespace Launcher.Pelronor.Communication
+Public Class PelronorMessaging
+    ''' <summary>
+    ''' Starts from the InstallSTR value and is overwritten with the switcher path by each SendWS
+    ''' call.
+    ''' </summary>
+    Private Shared InstallStr As String = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "InstallSTR", "C:\Program Files\Pelronor\")
+    Private Shared ReceiverWindow As IntPtr
+
+    Private Const WM_COPYDATA As Integer = 74
+
+    ''' <summary>
+    ''' Matches the Win32 COPYDATASTRUCT layout. Field order and types must stay as they are for
+    ''' marshalling.
+    ''' </summary>
+    Private Structure CopyData
+        Public dwData As IntPtr
+        Public cbData As Integer
+        Public lpData As IntPtr
+    End Structure
+#Region " Findwindow & Sendmessage "
+
+    ' The SendMessage() function sends the message specified
+    ' to one or more windows.
+    Private Declare Auto Function SendMessage Lib "user32" ( _
+            ByVal hWnd As IntPtr, _
+            ByVal Msg As Integer, _
+            ByVal wParam As IntPtr, _
+            ByRef lParam As CopyData _
+    ) As Boolean
+
+    ' The FindWindow() function gets the handle
+    ' to the first top level window.
+    Private Declare Auto Function FindWindow Lib "user32" ( _
+        ByVal lpClassName As String, _
+        ByVal lpWindowName As String _
+    ) As IntPtr
+
+#End Region
+#Region "For Wallpaper Switcher"
+    Public Enum AppList
+        WallpaperSwitcher
+    End Enum
+
+    ''' <summary>
+    ''' Only locates the switcher window and stores its handle in ReceiverWindow. True means the
+    ''' installed file version passed, even if FindWindow found no window and returned IntPtr.Zero.
+    ''' A ver below 1200, a missing file or an older version give False.
+    ''' </summary>
+    Private Shared Function SendWS(ByVal appTitle As String, ByVal ver As Integer) As Boolean
+        InstallStr = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher", "Wallpaper Switcher", Nothing)
+        Dim CoreVer As String
+        Select Case ver
+            Case Is >= 1200
+
+                If System.IO.File.Exists(InstallStr) Then
+                    CoreVer = FileVersionInfo.GetVersionInfo(InstallStr).FileVersion
+                    If CType(CoreVer.Replace(".", ""), Integer) >= ver Then
+                        If CInt(Registry.GetValue("HKEY_CURRENT_USER\Software\Pelronor\Wallpaper Switcher\Config", "Retro", 1)) = 1 Then
+                            appTitle = "Wallpaper Switcher"
+                        Else
+                            ' The title uses the first three characters of the version, for
+                            ' example "WS 1.2".
+                            appTitle = "WS " & CoreVer.Substring(0, 3)
+                        End If
+                        Dim Window As String = Nothing
+                        ' A Nothing class name makes FindWindow match any top-level window with
+                        ' this title.
+                        ReceiverWindow = PelronorMessaging.FindWindow(Window, appTitle)
+                        Return True
+                    End If
+                End If
+            Case Else
+                Return False
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' With overrideAppTitle True, the caller's appTitle is searched for as given.
+    ''' </summary>
+    Private Shared Function SendWS(ByVal appTitle As String, ByVal ver As Integer, ByVal overrideAppTitle As Boolean) As Boolean
+        InstallStr = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher", "Wallpaper Switcher", Nothing)
+        Dim CoreVer As String
+        Select Case ver
+            Case Is >= 1200
+
+                If System.IO.File.Exists(InstallStr) Then
+                    CoreVer = FileVersionInfo.GetVersionInfo(InstallStr).FileVersion
+                    If CType(CoreVer.Replace(".", ""), Integer) >= ver Then
+                        If overrideAppTitle = False Then
+                            If CInt(Registry.GetValue("HKEY_CURRENT_USER\Software\Pelronor\Wallpaper Switcher\Config", "Retro", 1)) = 1 Then
+                                appTitle = "Wallpaper Switcher"
+                            Else
+                                appTitle = "WS " & CoreVer.Substring(0, 3)
+                            End If
+                        End If
+                        Dim Window As String = Nothing
+                        ReceiverWindow = PelronorMessaging.FindWindow(Window, appTitle)
+                        Return True
+                    End If
+                End If
+
+            Case Else
+                Return False
+        End Select
+    End Function
+
+
+#End Region
+
+End Class
+
+End Namespace
