@@ -7,10 +7,15 @@ Public Module Cypher_Module
 #Region "Load New Font"
     Public ReadOnly Property ApplyFont(ByVal Size As Single, ByVal style As FontStyle) As Font
         Get
-            ' Each read reloads the font into a new collection. If loading failed, Families(0)
-            ' throws here, because LoadFont swallows its own errors.
+            ' Each read reloads the font into a new collection. Where the private font can't be
+            ' used (loading failed, or Mono's libgdiplus), the installed Garuda family is taken.
             LoadFont()
-            Return New Font(PelronorFonts.Families(0), Size, style, GraphicsUnit.Point)
+            Try
+                ApplyFont = New Font(PelronorFonts.Families(0), Size, style, GraphicsUnit.Point)
+                If ApplyFont.Height > 0 Then Return ApplyFont
+            Catch ex As Exception
+            End Try
+            Return New Font("Garuda", Size, style, GraphicsUnit.Point)
         End Get
     End Property
     Public Sub LoadFont()
@@ -42,12 +47,17 @@ Public Module Cypher_Module
         ''' cannot reset the cursor and the hand shows over the whole label.
         ''' </summary>
         Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
-            If (m.Msg = WM_SETCURSOR) Then
-                ' Instance 0 loads the shared system cursor, which never needs destroying.
-                SetCursor(LoadCursor(0, IDC_HAND))
-            Else
+            Try
+                If (m.Msg = WM_SETCURSOR) Then
+                    ' Instance 0 loads the shared system cursor, which never needs destroying.
+                    SetCursor(LoadCursor(0, IDC_HAND))
+                Else
+                    MyBase.WndProc(m)
+                End If
+            Catch ex As Exception
+                Console.WriteLine(ex.ToString)
                 MyBase.WndProc(m)
-            End If
+            End Try
         End Sub
     End Class
     Public Class Cypher_Image

@@ -28,17 +28,22 @@ Public Class Hover_Label
 
     Protected Overrides Sub WndProc(ByRef m As Message)
 
-        If m.Msg = WM_SETCURSOR Then
-            If ShowLNK Then
-                ' While ShowLNK is set the message never reaches the base handler, so the Cursor
-                ' property is ignored.
-                SetCursor(LoadCursor(0, IDC_HAND))
+        Try
+            If m.Msg = WM_SETCURSOR Then
+                If ShowLNK Then
+                    ' While ShowLNK is set the message never reaches the base handler, so the Cursor
+                    ' property is ignored.
+                    SetCursor(LoadCursor(0, IDC_HAND))
+                Else
+                    MyBase.WndProc(m)
+                End If
             Else
                 MyBase.WndProc(m)
             End If
-        Else
+        Catch ex As Exception
+            Console.WriteLine(ex.ToString())
             MyBase.WndProc(m)
-        End If
+        End Try
 
     End Sub
 

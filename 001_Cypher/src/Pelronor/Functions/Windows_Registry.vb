@@ -7,13 +7,14 @@ Public Class Windows_Registry
 
     ''' <summary>
     ''' Looks only under HKEY_CURRENT_USER, and only at the direct subkeys of Loc. On Error Resume
-    ''' Next makes any failure, such as a missing Loc, continue with the next statement.
+    ''' Next makes any failure, such as a missing Loc, continue with the next statement. Key names
+    ''' compare without case, as the registry does (Mono's emulated registry lists them lower-case).
     ''' </summary>
     Public Shared Function KeyExists(ByVal Loc As String, ByVal SubKeyName As String) As Boolean
         On Error Resume Next
         Dim aryKeys() As String = Registry.CurrentUser.OpenSubKey(Loc).GetSubKeyNames
         For Each strKey As String In aryKeys
-            If strKey = SubKeyName Then Return True
+            If String.Compare(strKey, SubKeyName, True) = 0 Then Return True
         Next
         Return False
     End Function
