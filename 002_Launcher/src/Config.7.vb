@@ -4,6 +4,10 @@ Partial Public Class config
 
 #Region "-> Capacity Properties [Besides CParsePED] [UC40]"
 #Region "   -> Mouse Events Pairs MouseEnter-Normal Image / MouseLeave-Default Image [UC80]"
+    Protected Friend Sub Control_MouseHover(sender As Object, e As EventArgs)
+        Config_MouseHover(Me, sender, True)
+    End Sub
+
     ''' <summary>
     ''' Shared MouseLeave handler for the image buttons. It clears the hint label and restores the
     ''' button's resting picture; names not listed below keep their current image.

@@ -10,14 +10,7 @@ Partial Public Class ConfigurationMain
 #Region "Menus"
 #End Region
 #Region "Menu Items"
-    Protected Friend WS1300PreviewStyleMI As MenuItem
-    Protected Friend WS1300PreviewSolidMI As MenuItem
-    Protected Friend WS1300PreviewStartupMI As MenuItem
 
-    Protected Friend WS1300ClassicRetroMI As MenuItem
-    Protected Friend WS1300ClassicTrayNotificationMI As MenuItem
-    Protected Friend WS1300ClassicLinkMI As MenuItem
-    Protected Friend WS1300ClassicSwitchMI As MenuItem
 #End Region
 #End Region
 #Region "Music Player"

@@ -12,6 +12,10 @@ Namespace Launcher
 Partial Public Class ConfigurationMain
 	Inherits System.Windows.Forms.Form
 
+	''' <summary>
+	''' Program is matched exactly in the value handlers but lowercased in the button and click
+	''' handlers. ProgramVersion is compared as a number, e.g. 1300.
+	''' </summary>
 	Public Program As String = main.MiddleLB.Text
 	Public Program_Version As String = main.VerNo.Text
 	Public ProgramVersion As Integer = main.VerNo.Text.Replace(".", "")
@@ -40,34 +44,8 @@ Partial Public Class ConfigurationMain
 	Private ShortcutCB_Des = "Creates or deletes a shortcut for " & Program & " on the desktop."
 	Private StartCB_Des = "Indicates whether to start " & Program & " when the system starts."
 	Private TrayCB_Des = "You can specify whether " & Program & " should start minimized in the notification tray."
-	Private InvertCycleCB_Des
-	Private DemandCB_Des
-	Private CustOptionsCmB_Des
-	Private PackageBTN_Des
-	Private LocateBTN_Des
-	Private GroupCB_Des
-	Private SelectIcoPIC_Des
 
 	'Page Two
-	Private MA_SuspendCB_Des As String
-	Private MA_NotifyCB_Des As String
-	Private MA_DefaultsBTN_Des As String
-	Private MA_SArchiveBTN_Des As String
-	Private MA_DefaultsCOM_Des As String
-	Private MA_DefaultsDUD_Des As String
-	Private MA_SA_SelectAllBTN_Des As String
-	Private MA_SA_ClearBTN_Des As String
-	Private MA_SA_ShutdownCB_Des As String
-	Private MA_SA_ListCB_Des As String
-	Private UC20_DecimalBTN_Des
-	Private UC20_DefaultBTN_Des
-	Private UC20_DefaultNUD_Des
-	Private UC20_ThousandSepCB_Des
-	Private UC20_DefaultDUD_Des
-	Friend WS1300ShowOnClickCheckBoxDes As String
-	Friend WS1300PromptsCheckBoxDes As String
-	Friend WS1300ClassicButtonDes As String
-	Friend WS1300PreviewButtonDes As String
 
 	Protected Friend ResetKeyPress As Boolean = False
 	Protected Friend PackageThemeForm As New Form
@@ -172,6 +150,17 @@ Partial Public Class ConfigurationMain
 		End If
 		' Painting is double-buffered to avoid flicker.
 		Me.SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer, True)
+	End Sub
+
+	''' <summary>
+	''' Builds the page for Program: the controls common to every program (Config_CommonPage) and
+	''' their descriptions.
+	''' </summary>
+	Protected Friend Sub Load_Config(ByVal Program As String)
+		CustOptionsCmB_Des = "Select a part of " & Program & " to customise. Hold Shift to reset a part instead."
+		PackageBTN_Des = "Saves " & Program & "'s current appearance as a theme file."
+		LocateBTN_Des = "Applies a theme file to " & Program & "."
+		Config_CommonPage(Me, Text_Clr, LButtons_Clr, Description_Clr)
 	End Sub
 
 	Protected Friend Sub LoadColors()

@@ -11,12 +11,6 @@ Namespace Launcher
 Partial Public Class ConfigurationMain
     Inherits Form
 
-    ''' <summary>
-    ''' Program is matched exactly in the value handlers but lowercased in the button and click
-    ''' handlers. ProgramVersion is compared as a number, e.g. 1300.
-    ''' </summary>
-    Public Program, Program_Version As String,
-           ProgramVersion As Integer
 
     'Config Generic Options
 
@@ -24,9 +18,6 @@ Partial Public Class ConfigurationMain
     'Milestone Archiver Config Defaults '
 
     'Wallpaper Switcher 1.3 Config Access/Bubble Controls (and comparative elements)
-    Protected Friend WS1300PreviewFavMI, WS1300PreviewStyleMI, WS1300PreviewSolidMI,
-                     WS1300PreviewStartupMI, WS1300ClassicRetroMI, WS1300ClassicTrayNotificationMI,
-                     WS1300ClassicLinkMI, WS1300ClassicSwitchMI As MenuItem
 
     ''' <summary>
     ''' A double click is handled as a single click, with any error ignored.

@@ -12,6 +12,14 @@ Partial Public Class ConfigurationMain
 
 #Region "Auto-Sizing"
     ''' <summary>
+    ''' Shows the control's description; Wallpaper Switcher 1300's own button pictures have no hover
+    ''' picture.
+    ''' </summary>
+    Protected Friend Sub Control_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Config_MouseHover(Me, sender, Not (Program.ToLower = "wallpaper switcher" AndAlso ProgramVersion >= 1300))
+    End Sub
+
+    ''' <summary>
     ''' This restores the normal image of the button the pointer left. Senders that are not controls
     ''' only get the help text cleared, and names not listed keep their current image.
     ''' </summary>

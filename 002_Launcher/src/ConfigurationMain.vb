@@ -45,7 +45,7 @@ Partial Public Class ConfigurationMain
 #Region "Form Startup"
 
     'descriptions and stuffs!
-    Private ResetBTN_Des, ShortcutCB_Des, StartCB_Des, TrayCB_Des, InvertCycleCB_Des, DemandCB_Des, CustOptionsCmB_Des,
+    Private InvertCycleCB_Des, DemandCB_Des, CustOptionsCmB_Des,
     PackageBTN_Des, LocateBTN_Des, GroupCB_Des, SelectIcoPIC_Des As Object
 
     'MANAGE ARCHIVES descriptions and stuffies!
@@ -101,15 +101,7 @@ Partial Public Class ConfigurationMain
     'UC20 VARIABLES
     'Conversion MENU
     Protected Friend UC20_ConversionGroupSTR As String
-    Protected Friend WithEvents UC20_AreaMI As System.Windows.Forms.MenuItem
-    Protected Friend WithEvents UC20_LengthMI As System.Windows.Forms.MenuItem
-    Protected Friend WithEvents UC20_MassMI As System.Windows.Forms.MenuItem
-    Protected Friend WithEvents UC20_TemperatureMI As System.Windows.Forms.MenuItem
-    Protected Friend WithEvents UC20_VolumeMI As System.Windows.Forms.MenuItem
-    Protected Friend WithEvents UC20_DensityMI As System.Windows.Forms.MenuItem
     'UC 25 variables
-    Protected Friend WithEvents UC25_QCSMI As System.Windows.Forms.MenuItem
-    Protected Friend WithEvents UC25_PROMI As System.Windows.Forms.MenuItem
 
 #End Region
 

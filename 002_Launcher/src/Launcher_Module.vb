@@ -172,6 +172,78 @@ L0:
     End Function
 
 
+    ''' <summary>
+    ''' The configuration dialogs' Control_MouseHover: DescriptionLB shows the description that the
+    ''' dialog keeps for the control (its field "Name_Des" or "NameDes"), and with Pictures an image
+    ''' button gets the _Hover picture of the one Control_MouseLeave puts back.
+    ''' </summary>
+    Friend Sub Config_MouseHover(ByVal Dialog As Form, ByVal sender As Object, ByVal Pictures As Boolean)
+        On Error Resume Next
+        Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+        Dim Field As Reflection.FieldInfo = If(Dialog.GetType.GetField(sender.Name & "_Des", Flags), Dialog.GetType.GetField(sender.Name & "Des", Flags))
+        If Dialog.Controls.ContainsKey("DescriptionLB") Then Dialog.Controls.Item("DescriptionLB").Text = CStr(Field.GetValue(Dialog))
+        If Pictures AndAlso TypeOf sender Is Control Then
+            Dim Name As String = sender.Name
+            If Name.StartsWith("UC20_") Or Name.StartsWith("S_") Then Name = Name.Substring(Name.IndexOf("_") + 1)
+            Dim Picture As Object = My.Resources.ResourceManager.GetObject(Name.Replace("ExExport", "Export").Replace("DurationBTN", "Duration") & "_Hover" & If(sender.Name = "S_DecimalBTN", "_Sight", ""))
+            If Picture IsNot Nothing Then sender.BackgroundImage = Picture
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Load_Config's common page, the same in both configuration dialogs: Start in Tray, Run on
+    ''' Startup and Display Shortcut, the Package and Locate theme buttons, the customisation list
+    ''' (the options CustOptions_SelectedIndexChanged handles), Reset, and DescriptionLB below the
+    ''' line. Each control is attached to the dialog's handler of its name and to its hover handlers.
+    ''' </summary>
+    Friend Sub Config_CommonPage(ByVal Dialog As Form, ByVal Text_Clr As Color, ByVal LButtons_Clr As Color, ByVal Description_Clr As Color)
+        Dim Options As New ComboBox With {.Name = "CustOptionsCmB", .DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(11, 76), .Size = New Size(110, 22)}
+        Options.Items.AddRange({"Icon", "Buttons", "Config", "Config Back", "Main", "Main Back", "Wall Active", "Wall Fade", "Switch", "Switch Text", "Text", "Horizontal Line", "Description"})
+        Dim Page() As Control = {
+            New CheckBox With {.Name = "TrayCB", .Text = "Start in Tray", .Location = New Point(350, 19)},
+            New CheckBox With {.Name = "StartCB", .Text = "Run on Startup", .Location = New Point(350, 51)},
+            New CheckBox With {.Name = "ShortcutCB", .Text = "Display Shortcut", .Location = New Point(350, 83)},
+            New Web_Label With {.Name = "PackageBTN", .Location = New Point(11, 13), .BackgroundImage = My.Resources.PackageBTN_Normal},
+            New Web_Label With {.Name = "LocateBTN", .Location = New Point(11, 44), .BackgroundImage = My.Resources.LocateBTN_Normal},
+            Options,
+            New Web_Label With {.Name = "ResetBTN", .Text = "Reset", .Location = New Point(350, 104), .TextAlign = ContentAlignment.MiddleCenter},
+            New Label With {.Name = "DescriptionLB", .AutoEllipsis = True, .BackColor = Color.Transparent, .ForeColor = Description_Clr, .Location = New Point(12, 130), .Size = New Size(445, 35), .TextAlign = ContentAlignment.MiddleCenter}}
+        For Each Item As Control In Page
+            If TypeOf Item Is CheckBox Then
+                Item.AutoSize = True
+                Item.BackColor = Color.Transparent
+                Item.ForeColor = Text_Clr
+            ElseIf TypeOf Item Is Web_Label Then
+                Item.Size = If(Item.Name = "ResetBTN", New Size(75, 18), New Size(110, 24))
+                Item.BackColor = LButtons_Clr
+                Item.ForeColor = Text_Clr
+                Item.Tag = "Cust_Distribution"
+                CType(Item, Label).BackgroundImageLayout = ImageLayout.Center
+            End If
+            Dialog.Controls.Add(Item)
+            If Item.Name <> "DescriptionLB" Then
+                Attach(Dialog, Item, "MouseHover", "Control_MouseHover")
+                Attach(Dialog, Item, "MouseLeave", "Control_MouseLeave")
+            End If
+        Next
+        For Each Name As String In {"TrayCB", "StartCB", "ShortcutCB"}
+            Attach(Dialog, Dialog.Controls(Name), "CheckStateChanged", Name & "_CheckStateChanged")
+        Next
+        Attach(Dialog, Dialog.Controls("PackageBTN"), "MouseClick", "PackageBTN_Click")
+        Attach(Dialog, Dialog.Controls("LocateBTN"), "MouseClick", "LocateBTN_Click")
+        Attach(Dialog, Dialog.Controls("ResetBTN"), "MouseClick", "ResetBTN_MouseClick")
+        Attach(Dialog, Options, "SelectedIndexChanged", "CustOptions_SelectedIndexChanged")
+        Attach(Dialog, Options, "KeyDown", "CustOptions_KeyDown")
+    End Sub
+
+    ''' <summary>
+    ''' Attaches the dialog's method Handler to the control's event.
+    ''' </summary>
+    Private Sub Attach(ByVal Dialog As Form, ByVal Item As Control, ByVal EventName As String, ByVal Handler As String)
+        Dim Target As Reflection.EventInfo = Item.GetType.GetEvent(EventName)
+        Target.AddEventHandler(Item, [Delegate].CreateDelegate(Target.EventHandlerType, Dialog, Dialog.GetType.GetMethod(Handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic)))
+    End Sub
+
     Public Class Web_Label
         Inherits System.Windows.Forms.Label
         ''' <summary>
@@ -190,8 +262,8 @@ L0:
         End Sub
         ''' <summary>
         ''' Setting the cursor without passing WM_SETCURSOR on keeps the default handler from
-        ''' restoring the arrow. With ShowLNK off, the message goes to the base handler. Exceptions
-        ''' are swallowed so none leaves WndProc.
+        ''' restoring the arrow. With ShowLNK off, the message goes to the base handler, as it does
+        ''' when the cursor calls fail (user32 isn't there under Mono).
         ''' </summary>
         Protected Overrides Sub WndProc(ByRef m As Message)
             Try
@@ -205,6 +277,8 @@ L0:
                     MyBase.WndProc(m)
                 End If
             Catch ex As Exception
+                Console.WriteLine(ex.ToString)
+                MyBase.WndProc(m)
             End Try
         End Sub
 
@@ -219,11 +293,16 @@ L0:
         ''' Always shows the hand cursor. Unlike Web_Label, there is no switch to turn it off.
         ''' </summary>
         Protected Overrides Sub WndProc(ByRef m As Message)
-            If m.Msg = WM_SETCURSOR Then
-                SetCursor(LoadCursor(0, IDC_HAND))
-            Else
+            Try
+                If m.Msg = WM_SETCURSOR Then
+                    SetCursor(LoadCursor(0, IDC_HAND))
+                Else
+                    MyBase.WndProc(m)
+                End If
+            Catch ex As Exception
+                Console.WriteLine(ex.ToString)
                 MyBase.WndProc(m)
-            End If
+            End Try
         End Sub
     End Class
     Public Class Web_Control
@@ -233,11 +312,16 @@ L0:
         Private Declare Function LoadCursor Lib "user32.dll" Alias "LoadCursor" (ByVal instance As Integer, ByVal nCursorNum As Integer) As Integer
         Private Declare Function SetCursor Lib "user32.dll" Alias "SetCursor" (ByVal nCursorNum As Integer) As Integer
         Protected Overrides Sub WndProc(ByRef m As Message)
-            If m.Msg = WM_SETCURSOR Then
-                SetCursor(LoadCursor(0, IDC_HAND))
-            Else
+            Try
+                If m.Msg = WM_SETCURSOR Then
+                    SetCursor(LoadCursor(0, IDC_HAND))
+                Else
+                    MyBase.WndProc(m)
+                End If
+            Catch ex As Exception
+                Console.WriteLine(ex.ToString)
                 MyBase.WndProc(m)
-            End If
+            End Try
         End Sub
     End Class
 

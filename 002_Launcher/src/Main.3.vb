@@ -111,8 +111,8 @@ Terminate:
             Demand_Data = New Demand
             Latest_Ver = Nothing
             ' A missing Demand.xml is recreated from the embedded resource before it is read.
-            If FileIO.FileSystem.FileExists(CStr(Pelronor_AppData & "Launcher\Demand.xml")) = False Then
-                FileIO.FileSystem.CreateDirectory(CStr(Registry.GetValue("HKEY_CURRENT_USER\Volatile Environment", "AppData", Nothing) & "\Pelronor\Launcher"))
+            If FileIO.FileSystem.FileExists(CStr(Pelronor_AppData & "\Launcher\Demand.xml")) = False Then
+                FileIO.FileSystem.CreateDirectory(CStr(Registry.GetValue("HKEY_CURRENT_USER\Volatile Environment", "APPDATA", Nothing) & "\Pelronor\Launcher"))
                 File.WriteAllText(CStr(Pelronor_AppData & "\Launcher\Demand.xml"), My.Resources.Demand)
             End If
             Demand_Data.ReadXml(Pelronor_AppData & "\Launcher\Demand.xml", XmlReadMode.IgnoreSchema)
@@ -162,8 +162,8 @@ Terminate:
                 VerNo.ForeColor = Launcher_Module.Pelronor_Red
             End If
         Catch ex As Exception
-            FileIO.FileSystem.CreateDirectory(CStr(Registry.GetValue("HKEY_CURRENT_USER\Volatile Environment", "AppData", Nothing) & "\Pelronor\Launcher"))
-            File.WriteAllText(CStr(Registry.GetValue("HKEY_CURRENT_USER\Volatile Environment", "AppData", Nothing) & "\Pelronor\Launcher\Demand.xml"), My.Resources.Demand)
+            FileIO.FileSystem.CreateDirectory(CStr(Registry.GetValue("HKEY_CURRENT_USER\Volatile Environment", "APPDATA", Nothing) & "\Pelronor\Launcher"))
+            File.WriteAllText(CStr(Registry.GetValue("HKEY_CURRENT_USER\Volatile Environment", "APPDATA", Nothing) & "\Pelronor\Launcher\Demand.xml"), My.Resources.Demand)
         End Try
     End Sub
 

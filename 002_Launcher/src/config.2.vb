@@ -127,6 +127,17 @@ Partial Public Class config
             End If
         End If
     End Sub
+    ''' <summary>
+    ''' Builds the page for Program: the controls common to every program (Config_CommonPage) and
+    ''' their descriptions.
+    ''' </summary>
+    Protected Friend Sub Load_Config(ByVal Program As String)
+        CustOptionsCmB_Des = "Select a part of " & Program & " to customise. Hold Shift to reset a part instead."
+        PackageBTN_Des = "Saves " & Program & "'s current appearance as a theme file."
+        LocateBTN_Des = "Applies a theme file to " & Program & "."
+        Config_CommonPage(Me, Text_Clr, LButtons_Clr, Description_Clr)
+    End Sub
+
     Protected Friend Sub Ensure_Colors()
         On Error Resume Next
         LButtons_Clr = Color.FromArgb(CInt(Registry.GetValue(main.RegSTR & Program & "\Config", "Buttons", Color.Gainsboro.ToArgb)))

@@ -83,7 +83,7 @@ Ex:     Exit Sub
         End With
     End Sub
     Protected Friend Sub PackageBTN_Click(ByVal sender As Object, ByVal e As MouseEventArgs)
-        On Error Resume Next
+        Try
 
         If e.Button = MouseButtons.Right Then
             Exit Sub
@@ -116,7 +116,7 @@ Ex:     Exit Sub
             .AutoSize = True
             .BackColor = Color.Transparent
             .ForeColor = Color.WhiteSmoke
-            .Font = main.Font(8.25!, FontStyle.Regular)
+            .Font = main.ApplyFont(8.25!, FontStyle.Regular)
             .Location = New Point(14, 9)
             .Name = "AppNameLB"
             .Text = "Application: " & Program
@@ -127,7 +127,7 @@ Ex:     Exit Sub
             .AutoSize = True
             .BackColor = Color.Transparent
             .ForeColor = Color.WhiteSmoke
-            .Font = main.Font(8.25!, FontStyle.Regular)
+            .Font = main.ApplyFont(8.25!, FontStyle.Regular)
             .Location = New Point(319, 9)
             .Name = "AppVerLB"
             .Text = "Version: " & Program_Version.ToString.Remove(3)
@@ -204,6 +204,8 @@ Ex:     Exit Sub
         End With
         ' This call blocks until the dialog closes.
         PackageThemeFRM.ShowDialog()
+        Catch ex As Exception
+        End Try
     End Sub
     Protected Friend Sub Text_Changed(ByVal sender As Object, ByVal e As EventArgs)
         If TypeOf sender Is TextBox Then

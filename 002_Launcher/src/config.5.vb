@@ -69,7 +69,7 @@ Partial Public Class config
                         ' The loop tries only slot numbers below the root key's subkey count.
                         ' Names are padded to two digits, so 3 gives "Slot : 03" and 12 gives
                         ' "Slot : 12".
-                        For i As Integer = 0 To Registry.CurrentUser.OpenSubKey(Root, 0).SubKeyCount - 1
+                        For i As Integer = 0 To Registry.CurrentUser.OpenSubKey(Root, False).SubKeyCount - 1
                             If i < 10 Then
                                 Slot = "Slot : 0" & i
                             Else

@@ -17,8 +17,6 @@ Partial Public Class config
     Protected Friend Package_Author, Package_Theme, Package_Comment As String
     Protected Friend WS_Duration_Mode As Integer
     Protected Friend UC20_ConversionGroupSTR As String
-    Protected Friend WithEvents UC20_ConversionGroup_Menu As ContextMenu, UC20_AreaMI, UC20_LengthMI, UC20_MassMI, UC20_TemperatureMI, UC20_VolumeMI, UC20_DensityMI As MenuItem
-    Protected Friend WithEvents UC25_Export_Menu As ContextMenu, UC25_QCSMI, UC25_PROMI As MenuItem
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

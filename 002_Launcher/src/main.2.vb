@@ -87,8 +87,12 @@ Partial Public Class main
 
 #Region "Live - Feed"
     Public RSSFeedSTR As New StringBuilder
-    Public Feed_BWorker As New BackgroundWorker
-    Public LiveContextMenu As New ContextMenu
+    ''' <summary>
+    ''' DoWork runs off the UI thread, so labels should only be updated in the ProgressChanged or
+    ''' RunWorkerCompleted handlers.
+    ''' </summary>
+    Public WithEvents Feed_BWorker As New BackgroundWorker
+    Public WithEvents LiveContextMenu As New ContextMenu
     Public Download As New WebClient
     Public TestSTR As New StringBuilder
     Public ScrollSTR As New StringBuilder

@@ -440,7 +440,6 @@ Partial Public Class main
 
     End Sub
 
-    Protected Friend WithEvents LiveContextMenu As ContextMenu
     Protected Friend Sub LiveContextMenu_Collapse(ByVal sender As Object, ByVal e As System.EventArgs) Handles LiveContextMenu.Collapse
 
         While LiveContextMenu.MenuItems.Count <> 0
@@ -609,7 +608,7 @@ Partial Public Class main
         If Not ProcessesRunning(SelectedProgram) Then
             If FRunInt = 0 Then
 
-                If PresetMode_Text("Would you like to view " & MiddleLB.Text & "'s tutorial before you begin?") = Windows.Forms.DialogResult.OK Then
+                If PresetMode_Text("Would you like to view " & MiddleLB.Text & "'s tutorial before you begin?", 0, Nothing) = Windows.Forms.DialogResult.OK Then
                     HelpCentreSub(MiddleLB.Text)
                 End If
 
@@ -617,7 +616,7 @@ Partial Public Class main
             Launcher_Admin()
             Launcher_Visibility(3)
         Else
-            PresetMode_Text(MiddleLB.Text & " is already running.")
+            PresetMode_Text(MiddleLB.Text & " is already running.", 0, Nothing)
         End If
         Exit Sub
 Failure:

@@ -33,8 +33,8 @@ Partial Public Class main
                 LiveContextMenu.MenuItems.Item(4).Checked = False
             End If
             AddHandler LiveContextMenu.MenuItems.Item(4).Click, AddressOf Invert_Cycle_Switch
-            AddHandler LiveContextMenu.MenuItems.Item(1).Click, AddressOf y
-            AddHandler LiveContextMenu.MenuItems.Item(2).Click, AddressOf z
+            AddHandler LiveContextMenu.MenuItems.Item(1).Click, AddressOf CycleType_Switch_Cycle
+            AddHandler LiveContextMenu.MenuItems.Item(2).Click, AddressOf CycleType_Switch_Scroll
             ' True checks Applications, False checks Documentation. Only one of the two is marked.
             If CycleType = True Then
                 LiveContextMenu.MenuItems.Item(1).RadioCheck = True

@@ -428,6 +428,9 @@ Bill:
                 Return New Font(PelronorFonts.Families(0), Size, Style, GraphicsUnit.Point)
             End Get
         End Property
+        Public Function MS_Sans_Serif(ByVal Size As Single, ByVal Style As FontStyle) As Font
+            Return New Font("Microsoft Sans Serif", Size, Style, GraphicsUnit.Point)
+        End Function
 #End Region
 
 #Region "Hide_Caret"

@@ -154,11 +154,6 @@ Partial Public Class main
 
 #Region "Class_Definitive_Variables"
 
-    ''' <summary>
-    ''' DoWork runs off the UI thread, so labels should only be updated in the ProgressChanged or
-    ''' RunWorkerCompleted handlers.
-    ''' </summary>
-    Private WithEvents Feed_BWorker As BackgroundWorker
 
 #End Region
 

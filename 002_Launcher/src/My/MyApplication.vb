@@ -5,17 +5,17 @@ Namespace My
 Partial Class MyApplication
 
     Protected Friend Sub LA_Startup() Handles Me.Startup
-        main.Critical_ComponentSearch()
+        My.Forms.main.Critical_ComponentSearch()
         ' Exact, case-sensitive match: under any other product name, web shortcuts are never
         ' fetched.
         If System.Windows.Forms.Application.ProductName = "Launcher" Then
-            main.GetWebLNK()
+            My.Forms.main.GetWebLNK()
         End If
     End Sub
 
     Private Sub LA_Fail(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
         ' End then stops the process immediately, so form closing handlers never run.
-        MessageBox.Show("Launcher suffered a fatal error and will now close.", main.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        MessageBox.Show("Launcher suffered a fatal error and will now close.", My.Forms.main.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End
     End Sub
 

@@ -1,12 +1,12 @@
 Imports Microsoft.Win32
 Namespace Launcher.Pelronor.Communication
-Public Class PelronorMessaging
+Public Module PelronorMessaging
     ''' <summary>
     ''' Starts from the InstallSTR value and is overwritten with the switcher path by each SendWS
     ''' call.
     ''' </summary>
-    Private Shared InstallStr As String = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "InstallSTR", "C:\Program Files\Pelronor\")
-    Private Shared ReceiverWindow As IntPtr
+    Private InstallStr As String = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "InstallSTR", "C:\Program Files\Pelronor\")
+    Private ReceiverWindow As IntPtr
 
     Private Const WM_COPYDATA As Integer = 74
 
@@ -48,7 +48,7 @@ Public Class PelronorMessaging
     ''' installed file version passed, even if FindWindow found no window and returned IntPtr.Zero.
     ''' A ver below 1200, a missing file or an older version give False.
     ''' </summary>
-    Private Shared Function SendWS(ByVal appTitle As String, ByVal ver As Integer) As Boolean
+    Private Function SendWS(ByVal appTitle As String, ByVal ver As Integer) As Boolean
         InstallStr = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher", "Wallpaper Switcher", Nothing)
         Dim CoreVer As String
         Select Case ver
@@ -79,7 +79,7 @@ Public Class PelronorMessaging
     ''' <summary>
     ''' With overrideAppTitle True, the caller's appTitle is searched for as given.
     ''' </summary>
-    Private Shared Function SendWS(ByVal appTitle As String, ByVal ver As Integer, ByVal overrideAppTitle As Boolean) As Boolean
+    Private Function SendWS(ByVal appTitle As String, ByVal ver As Integer, ByVal overrideAppTitle As Boolean) As Boolean
         InstallStr = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher", "Wallpaper Switcher", Nothing)
         Dim CoreVer As String
         Select Case ver
@@ -107,8 +107,33 @@ Public Class PelronorMessaging
     End Function
 
 
+    ''' <summary>
+    ''' Finds the receiving program's window as SendWS does and sends Message to it as UTF-16 text
+    ''' in a WM_COPYDATA message. False when the version check fails or no window is found.
+    ''' </summary>
+    Public Function PelronorSendMessage(ByVal App As AppList, ByVal ver As Integer, ByVal Message As String) As Boolean
+        Return SendWS(Nothing, ver) AndAlso SendText(Message)
+    End Function
+
+    ''' <summary>
+    ''' The same, searching for the window titled appTitle as given.
+    ''' </summary>
+    Public Function PelronorSendMessage(ByVal App As AppList, ByVal appTitle As String, ByVal ver As Integer, ByVal Message As String) As Boolean
+        Return SendWS(appTitle, ver, True) AndAlso SendText(Message)
+    End Function
+
+    Private Function SendText(ByVal Message As String) As Boolean
+        If ReceiverWindow = IntPtr.Zero Then Return False
+        Dim Data As New CopyData With {.cbData = Message.Length * 2, .lpData = Runtime.InteropServices.Marshal.StringToHGlobalUni(Message)}
+        Try
+            Return SendMessage(ReceiverWindow, WM_COPYDATA, IntPtr.Zero, Data)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(Data.lpData)
+        End Try
+    End Function
+
 #End Region
 
-End Class
+End Module
 
 End Namespace
