@@ -5,8 +5,11 @@ Imports System.IO
 
 Namespace Launcher
 Public Module Launcher_Module
-    Public Pelronor_Red As Color = Color.FromArgb(8985116)
-    Public Pelronor_Green As Color = Color.FromArgb(31026)
+    ''' <summary>
+    ''' Opaque: the RGB values alone carry alpha 0, which text drawn with GDI+ (as under Mono) doesn't show.
+    ''' </summary>
+    Public Pelronor_Red As Color = Color.FromArgb(255, Color.FromArgb(8985116))
+    Public Pelronor_Green As Color = Color.FromArgb(255, Color.FromArgb(31026))
     ''' <summary>
     ''' Read once when the module is first used. The default folder applies only when the CoreSTR
     ''' value is absent, and the fonts folder is appended after a separator.
@@ -171,6 +174,23 @@ L0:
         End Try
     End Function
 
+
+    ''' <summary>
+    ''' The processes of the program Name, as Process.GetProcessesByName finds them. Under Mono every
+    ''' other program it runs is named after the runtime ("mono-sgen"), so there the processes whose
+    ''' command line runs Name.exe count too.
+    ''' </summary>
+    Public Function ProcessesByName(ByVal Name As String) As Process()
+        Dim Found As New List(Of Process)(Process.GetProcessesByName(Name))
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return Found.ToArray
+        For Each Other As Process In Process.GetProcesses
+            Try
+                If Other.ProcessName.StartsWith("mono") AndAlso File.ReadAllText("/proc/" & Other.Id & "/cmdline").Split(ChrW(0)).Any(Function(Arg) Path.GetFileName(Arg) = Name & ".exe") Then Found.Add(Other)
+            Catch ex As Exception
+            End Try
+        Next
+        Return Found.ToArray
+    End Function
 
     ''' <summary>
     ''' The configuration dialogs' Control_MouseHover: DescriptionLB shows the description that the

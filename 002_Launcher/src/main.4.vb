@@ -216,7 +216,7 @@ Partial Public Class main
     Function ProcessesRunning(ByVal ProcessName As String) As Boolean
 
         Try
-            Return System.Diagnostics.Process.GetProcessesByName(ProcessName).GetUpperBound(0) + 1
+            Return ProcessesByName(ProcessName).GetUpperBound(0) + 1
         Catch ex As Exception
             Return False
         End Try
@@ -660,12 +660,12 @@ Failure:
             Else
                 SelectedProgram = MiddleLB.Text
             End If
-            For Each p As Process In System.Diagnostics.Process.GetProcessesByName(SelectedProgram)
+            For Each p As Process In ProcessesByName(SelectedProgram)
                 p.CloseMainWindow()
                 If ProcessesRunning(SelectedProgram) = True Then
                     p.Kill()
                 End If
-                Process.Start(SelectedProgram)
+                Process.Start(ProgramLocation)
             Next
 
         Catch ex As Exception
@@ -682,7 +682,7 @@ Failure:
         Else
             SelectedProgram = MiddleLB.Text
         End If
-        For Each p In System.Diagnostics.Process.GetProcessesByName(SelectedProgram)
+        For Each p In ProcessesByName(SelectedProgram)
             Try
                 p.Kill()
             Catch ex As Exception

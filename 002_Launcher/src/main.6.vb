@@ -332,7 +332,7 @@ Bill:
             If ProcessesRunning("ClockED") Then
                 ' Exit For stops after the first match, so only one ClockED process is killed per
                 ' click.
-                For Each _Process As System.Diagnostics.Process In System.Diagnostics.Process.GetProcessesByName("ClockED")
+                For Each _Process As System.Diagnostics.Process In ProcessesByName("ClockED")
                     _Process.Kill()
                     Exit For
                 Next
@@ -383,17 +383,19 @@ Bill:
             End Try
         End Sub
         ''' <summary>
-        ''' Each read rebuilds PelronorFonts through LoadFont, replacing the previous collection. It
-        ''' returns Nothing if loading fails or the collection holds no family.
+        ''' Each read rebuilds PelronorFonts through LoadFont, replacing the previous collection. Where
+        ''' the private font can't be used (loading failed, or Mono's libgdiplus), the installed
+        ''' family of the same font, Garuda, is taken.
         ''' </summary>
         Default Public ReadOnly Property ApplyFont(ByVal Size As Single, ByVal style As FontStyle) As Font
             Get
                 Try
                     LoadFont()
-                    Return New Font(PelronorFonts.Families(0), Size, style, GraphicsUnit.Point)
+                    ApplyFont = New Font(PelronorFonts.Families(0), Size, style, GraphicsUnit.Point)
+                    If ApplyFont.Height > 0 Then Return ApplyFont
                 Catch ex As Exception
-                    Return Nothing
                 End Try
+                Return New Font("Garuda", Size, style, GraphicsUnit.Point)
             End Get
         End Property
 #End Region
