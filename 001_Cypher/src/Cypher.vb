@@ -51,8 +51,25 @@ Public Class Cypher
 #End Region
 
 #Region "Processes"
+    ''' <summary>
+    ''' The processes of the program Name. Under Mono every other managed program is named after the
+    ''' runtime ("mono-sgen", or its path), so there the processes whose command line runs Name.exe
+    ''' count too.
+    ''' </summary>
+    Public Shared Function ProcessesByName(ByVal Name As String) As Process()
+        Dim Found As New List(Of Process)(Process.GetProcessesByName(Name))
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return Found.ToArray
+        For Each Other As Process In Process.GetProcesses
+            Try
+                If Path.GetFileName(Other.ProcessName).StartsWith("mono") AndAlso File.ReadAllText("/proc/" & Other.Id & "/cmdline").Split(ChrW(0)).Any(Function(Arg) Path.GetFileName(Arg) = Name & ".exe") Then Found.Add(Other)
+            Catch ex As Exception
+            End Try
+        Next
+        Return Found.ToArray
+    End Function
+
     Public Shared Function ProcessesRunning(ByVal Name As String) As Boolean
-        Return Process.GetProcessesByName(Name).Length > 0
+        Return ProcessesByName(Name).Length > 0
     End Function
 
     ''' <summary>
@@ -60,7 +77,7 @@ Public Class Cypher
     ''' </summary>
     Public Shared Sub SingleInstance(ByVal Name As String, ByVal Kill As Boolean)
         If Not Kill Then Exit Sub
-        For Each Other As Process In Process.GetProcessesByName(Name)
+        For Each Other As Process In ProcessesByName(Name)
             If Other.Id <> Process.GetCurrentProcess.Id Then Other.Kill()
         Next
     End Sub

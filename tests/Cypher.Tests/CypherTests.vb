@@ -92,6 +92,13 @@ Public Class CypherServicesTests
     Public Sub RunningProcessesAreFoundByName()
         Assert.True(Global.Cypher.Cypher.ProcessesRunning(Process.GetCurrentProcess.ProcessName))
         Assert.False(Global.Cypher.Cypher.ProcessesRunning("NoSuchPelronorProgram"))
+        ' Another managed program: under Mono its process is named after the runtime.
+        Using Other As Process = Process.Start(New ProcessStartInfo("csharp", "-e ""System.Threading.Thread.Sleep(20000);""") With {.UseShellExecute = False})
+            Threading.Thread.Sleep(1000)
+            Assert.Contains(Other.Id, Global.Cypher.Cypher.ProcessesByName("csharp").Select(Function(Found) Found.Id))
+            Global.Cypher.Cypher.SingleInstance("csharp", True)
+            Assert.True(Other.WaitForExit(5000))
+        End Using
     End Sub
 
     <Fact>
