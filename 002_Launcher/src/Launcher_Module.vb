@@ -228,6 +228,8 @@ L0:
             Options,
             New Web_Label With {.Name = "ResetBTN", .Text = "Reset", .Location = New Point(350, 104), .TextAlign = ContentAlignment.MiddleCenter},
             New Label With {.Name = "DescriptionLB", .AutoEllipsis = True, .BackColor = Color.Transparent, .ForeColor = Description_Clr, .Location = New Point(12, 130), .Size = New Size(445, 35), .TextAlign = ContentAlignment.MiddleCenter}}
+        ' The page is laid out in the designer's client size, which font scaling (Mono's) may shrink.
+        Dialog.ClientSize = New Size(469, 174)
         For Each Item As Control In Page
             If TypeOf Item Is CheckBox Then
                 Item.AutoSize = True
