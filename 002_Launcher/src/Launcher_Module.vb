@@ -174,22 +174,13 @@ L0:
         End Try
     End Function
 
-
     ''' <summary>
-    ''' The processes of the program Name, as Process.GetProcessesByName finds them. Under Mono every
-    ''' other program it runs is named after the runtime ("mono-sgen"), so there the processes whose
-    ''' command line runs Name.exe count too.
+    ''' The processes of the program Name, as the library finds them (under Mono, where every other
+    ''' program is named after the runtime, by the Name.exe in their command line).
     ''' </summary>
-    Public Function ProcessesByName(ByVal Name As String) As Process()
-        Dim Found As New List(Of Process)(Process.GetProcessesByName(Name))
-        If Type.GetType("Mono.Runtime") Is Nothing Then Return Found.ToArray
-        For Each Other As Process In Process.GetProcesses
-            Try
-                If Other.ProcessName.StartsWith("mono") AndAlso File.ReadAllText("/proc/" & Other.Id & "/cmdline").Split(ChrW(0)).Any(Function(Arg) Path.GetFileName(Arg) = Name & ".exe") Then Found.Add(Other)
-            Catch ex As Exception
-            End Try
-        Next
-        Return Found.ToArray
+    Public Function Cypher_ProcessesByName(ByVal Name As String) As Process()
+        Dim CypherDLL As Reflection.Assembly = LoadFrom(Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "CoreSTR", "C:\Program Files\Pelronor\Launcher\") & "Cypher.dll")
+        Return CypherDLL.GetType("Cypher.Cypher").InvokeMember("ProcessesByName", Reflection.BindingFlags.InvokeMethod, Type.DefaultBinder, "", {Name})
     End Function
 
     ''' <summary>

@@ -216,7 +216,7 @@ Partial Public Class main
     Function ProcessesRunning(ByVal ProcessName As String) As Boolean
 
         Try
-            Return ProcessesByName(ProcessName).GetUpperBound(0) + 1
+            Return Cypher_ProcessesByName(ProcessName).GetUpperBound(0) + 1
         Catch ex As Exception
             Return False
         End Try
@@ -660,7 +660,7 @@ Failure:
             Else
                 SelectedProgram = MiddleLB.Text
             End If
-            For Each p As Process In ProcessesByName(SelectedProgram)
+            For Each p As Process In Cypher_ProcessesByName(SelectedProgram)
                 p.CloseMainWindow()
                 If ProcessesRunning(SelectedProgram) = True Then
                     p.Kill()
@@ -682,7 +682,7 @@ Failure:
         Else
             SelectedProgram = MiddleLB.Text
         End If
-        For Each p In ProcessesByName(SelectedProgram)
+        For Each p In Cypher_ProcessesByName(SelectedProgram)
             Try
                 p.Kill()
             Catch ex As Exception

@@ -332,7 +332,7 @@ Bill:
             If ProcessesRunning("ClockED") Then
                 ' Exit For stops after the first match, so only one ClockED process is killed per
                 ' click.
-                For Each _Process As System.Diagnostics.Process In ProcessesByName("ClockED")
+                For Each _Process As System.Diagnostics.Process In Cypher_ProcessesByName("ClockED")
                     _Process.Kill()
                     Exit For
                 Next

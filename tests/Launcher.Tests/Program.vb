@@ -23,17 +23,22 @@ Public Module Program
 
     ''' <summary>
     ''' Runs Job ("Class.Method" of this assembly) in a child process; fails with its output when
-    ''' the job fails.
+    ''' the job fails. A child whose Mono couldn't open the X display (now and then on a busy machine,
+    ''' before the server sees the connection) is started again.
     ''' </summary>
     Public Sub InProgram(ByVal Job As String)
         Install.Ensure()
         Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Launcher.Tests.exe") & """ " & Job) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using Child As Process = Process.Start(Info)
-            Dim Output = Child.StandardOutput.ReadToEndAsync()
-            If Not Child.WaitForExit(120000) Then Child.Kill()
-            Child.WaitForExit()
-            Assert.True(Child.ExitCode = 0, Output.Result.Substring(Math.Max(0, Output.Result.IndexOf("FAILED: "))))
-        End Using
+        For Attempt As Integer = 1 To 3
+            Using Child As Process = Process.Start(Info)
+                Dim Output = Child.StandardOutput.ReadToEndAsync()
+                If Not Child.WaitForExit(120000) Then Child.Kill()
+                Child.WaitForExit()
+                If Child.ExitCode <> 0 AndAlso Output.Result.Contains("Could not open display") AndAlso Attempt < 3 Then Continue For
+                Assert.True(Child.ExitCode = 0, Output.Result.Substring(Math.Max(0, Output.Result.IndexOf("FAILED: "))))
+                Return
+            End Using
+        Next
     End Sub
 
     ''' <summary>
