@@ -206,4 +206,11 @@ Public Class Search : Inherits ContainerControl
             Console.WriteLine(ex.ToString)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Leaves search mode: the magnifier comes back and the box shows its watermark.
+    ''' </summary>
+    Public Sub EndSearch()
+        Searching = False
+    End Sub
 End Class

@@ -14,8 +14,6 @@ Partial Public Class main
     Dim QA_AddNLB
     Dim QA_DeleLB
     Dim QA_StatLB
-    Private Property VPQA_Edit As ViewListPanel
-    Private Property QaFollowingInt As Integer
 
     Private PreviousQuestionDetails As QuestionDetails
 

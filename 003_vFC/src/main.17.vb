@@ -10,7 +10,6 @@ Partial Public Class main
 
 #Region "IE (Import/Export)"
     'Panel Controls
-    Private Property IEPanel As Panel
     Dim IE_ImpoLB, IE_ExpoLB, IE_ExDeLB As Label
     ''' <summary>
     ''' These are typed Object because their class is only known after Cypher.dll is loaded. Every
@@ -237,7 +236,7 @@ Partial Public Class main
                 .TextAlign = HorizontalAlignment.Center
                 .Value = 1
                 ViewToolTip.SetToolTip(IE_VersNU, "Set Question Pack's Version")
-                AddHandler .GotFocus, AddressOf NU_GotFocus
+                AddHandler .GotFocus, AddressOf Control_HideCaret
             End With
 
             With IE_DateDP

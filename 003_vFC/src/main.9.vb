@@ -16,7 +16,6 @@ Partial Public Class main
     ''' </summary>
     Protected Friend Const LauncherMin As Integer = 1201
     Protected Friend Const EFHMin As Integer = 12
-    Private Property VPQA_Edit As ViewListPanel
 
 
 #Region "   ## Registry Based Variables ##   "

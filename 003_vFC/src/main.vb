@@ -36,11 +36,6 @@ Partial Public Class main
 
     Private Const _tsOpenInFullScreenReg As String = "TsOpenInFullscreen"
 
-    Private Property QAPanel As Panel
-    Private Property FSPanel As Panel
-    Private Property STPanel As Panel
-    Private Property IEPanel As Panel
-    Private Property TSPanel As Panel
 
 #Region "LVFC Loader"
     Protected Friend Sub args()

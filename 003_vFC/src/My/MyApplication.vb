@@ -5,15 +5,20 @@ Namespace My
         Private firstInstance As Boolean = False
 
         Public Sub vFC_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles Me.Startup
+            ' The component check sets CoreSTR, which the instance check and the profile load
+            ' below need; the window opens on the Q&A view.
+            My.Forms.main.Critical_ComponentSearch()
+            My.Forms.main.SingleInstance("vFlashCard", True)
+            My.Forms.main.CurrentViewPanel = My.Forms.main.VP_Que
             If e.CommandLine.Count > 0 Then
                 Dim ProfilePath As String = e.CommandLine.Item(0).ToString
                 ' Directory part of the argument without its trailing backslash, e.g.
                 ' "C:\Packs\a.epf" gives "C:\Packs".
                 Dim ProfileDirectory As String = ProfilePath.Substring(0, ProfilePath.LastIndexOf("\"))
-                If Not ProfileDirectory = main.AppDataSTR & "\Pelronor\vFlash Card\2.0\Profiles\" Then
-                    If System.Windows.Forms.MessageBox.Show("Would you like to Import the Question Pack?", main.ProductName, Windows.Forms.MessageBoxButtons.YesNo, Windows.Forms.MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
+                If Not ProfileDirectory = My.Forms.main.AppDataSTR & "\Pelronor\vFlash Card\2.0\Profiles\" Then
+                    If System.Windows.Forms.MessageBox.Show("Would you like to Import the Question Pack?", My.Forms.main.ProductName, Windows.Forms.MessageBoxButtons.YesNo, Windows.Forms.MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
                         Try
-                            With main
+                            With My.Forms.main
                                 ' If IE_NextProfileINT returns 3, the copy is named
                                 ' "Profile_3.epf".
                                 Dim filename As String = "Profile_" & .IE_NextProfileINT() & ".epf"
@@ -24,7 +29,7 @@ Namespace My
                                 System.Windows.Forms.MessageBox.Show("The Importation Process has been Successfully Completed", .ProductName, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information)
                             End With
                         Catch ex As Exception
-                            System.Windows.Forms.MessageBox.Show("The Importation Process Failed", main.ProductName, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
+                            System.Windows.Forms.MessageBox.Show("The Importation Process Failed", My.Forms.main.ProductName, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
                             ' An empty string equals Nothing in a VB comparison, so clearing the
                             ' path here stops any load below.
                             ProfilePath = ""
@@ -34,14 +39,12 @@ Namespace My
                 ' The unescaped dot matches any character, so names ending "x.EPF", "a.ep" or
                 ' "aepf" all pass, case-insensitively.
                 If Not ProfilePath = Nothing AndAlso Text.RegularExpressions.Regex.IsMatch(ProfilePath, ".epf?$", Text.RegularExpressions.RegexOptions.IgnoreCase) Then
-                    main.CurrentProfile = ProfilePath
-                    main.Load_Profile(main.CurrentProfile)
-                    main.Reload_Profile()
+                    My.Forms.main.CurrentProfile = ProfilePath
+                    My.Forms.main.Load_Profile(My.Forms.main.CurrentProfile)
+                    My.Forms.main.Reload_Profile()
                 End If
             End If
-            ' This call runs only after any import and load above have finished.
-            main.SingleInstance("vFC", True)
-            main.Critical_ComponentSearch()
+            My.Forms.main.args()
         End Sub
 
         Public Sub vFC_UnhandledException(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
