@@ -21,7 +21,7 @@ Public Class ViewButton : Inherits vFC_Pulse
         Dim img As Image = If(snap, SnappedImage, FullImage)
         If img IsNot Nothing Then e.Graphics.DrawImage(img, 0, (Height - img.Height) \ 2, img.Width, img.Height)
         If Not snap Then
-            TextRenderer.DrawText(e.Graphics, Text, Font, New Rectangle(48, 0, Width - 48, Height), ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.Left)
+            TextRenderer.DrawText(e.Graphics, Text, Font, New Rectangle(48, 0, Width - 48, Height), ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.Left Or TextFormatFlags.NoPrefix)
         End If
         If Hover AndAlso pointerIn Then
             Using light As New SolidBrush(Color.FromArgb(40, Color.White))

@@ -22,8 +22,8 @@ Partial Public Class main
     Inherits System.Windows.Forms.Form
 
     '' Members
-    Friend ReadOnly EPF_EncryptPASS_1000 As String
-    Friend ReadOnly EPF_EncryptSALT_1000 As String
+    Friend ReadOnly EPF_EncryptPASS_1000 As String = "<ENCRYPTION_PASSWORD>"
+    Friend ReadOnly EPF_EncryptSALT_1000 As String = "<ENCRYPTION_SALT>"
 
     Private IE_ImDeLB As Label
     Private IE_INameTX, IE_IDescTX, IE_IAuthTX, IE_ICateTX, _

@@ -6,13 +6,14 @@ Partial Public Class main
         ' The registry layout of the suite: the installer's APPDATA value, and this program's
         ' settings under its product name, where the Launcher's configuration writes them.
         AppDataSTR = CStr(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Volatile Environment", "APPDATA", Nothing))
-        RegSTR_CU = "Software\Pelronor\" & Application.ProductName & "\"
-        RegSTR = "HKEY_CURRENT_USER\" & RegSTR_CU
-        vFcRegistryConfig = RegSTR & "Config"
-        RegSTR_Profile = RegSTR & "Profiles"
+        RegSTR_CU = "Software\Pelronor\" & Me.ProductName & "\"
+        RegSTR = "HKEY_CURRENT_USER\Software\Pelronor\" & Me.ProductName
+        vFcRegistryConfig = RegSTR & "\Config"
+        RegSTR_Profile = RegSTR & "\Profiles"
         Panel_Back = Color.FromArgb(250, 250, 250) : Panel_BackColor = Panel_Back : AuxPanel_Back = Color.WhiteSmoke
         LightGrey = Color.FromArgb(232, 232, 232) : ViewPanel_BackColor = LightGrey : DarkGrey = Color.FromArgb(80, 80, 80)
         InvalidRed = Color.FromArgb(204, 51, 51) : ButtonBlue = Color.FromArgb(51, 122, 183)
+        VP_Se1 = New Point(0, 165) : VP_Se2 = New Point(0, 225)
         Load_Settings(True)
         Load_ViewPanel()
         Pysi_Settings()

@@ -8,6 +8,16 @@ Partial Public Class main
     ''' </summary>
     Private Const vbUnchecked As CheckState = CheckState.Unchecked
 
+    ''' <summary>
+    ''' The program's product version, as .NET gives it: Mono's Control.ProductVersion reads an
+    ''' attribute that compilers don't emit and always gives "1.0.0.0".
+    ''' </summary>
+    Public Shadows ReadOnly Property ProductVersion As String
+        Get
+            Return FileVersionInfo.GetVersionInfo(GetType(main).Assembly.Location).ProductVersion
+        End Get
+    End Property
+
     Private Declare Function HideCaret Lib "user32" (ByVal hWnd As Boolean) As Boolean
 
     Private _currentViewPanel As ViewButton
