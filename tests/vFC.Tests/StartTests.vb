@@ -30,4 +30,28 @@ Public Class StartTests
         Assert.EndsWith("Profile_1.epf", Form.CurrentProfile)
         Assert.Equal({"Capital of France?", "2 + 2"}, Form.QA_ViewList.Items.Cast(Of ListViewItem).Select(Function(Row) Row.Text))
     End Sub
+
+    <Fact>
+    Public Sub SecondStartLeavesTheRunningProgramAlone()
+        Install.Ensure()
+        Dim Started As Date = Date.Now
+        Using First As Process = StartProgram()
+            Try
+                ' The running program listens for the next instances on a pipe of its own.
+                Do Until First.HasExited OrElse Directory.GetFiles(Path.GetTempPath, "CoreFxPipe_*").Any(Function(Pipe) File.GetCreationTime(Pipe) >= Started.AddSeconds(-1))
+                    Threading.Thread.Sleep(200)
+                Loop
+                Using Second As Process = StartProgram()
+                    Assert.True(Second.WaitForExit(20000))
+                End Using
+                Assert.False(First.HasExited)
+            Finally
+                If Not First.HasExited Then First.Kill()
+            End Try
+        End Using
+    End Sub
+
+    Private Function StartProgram() As Process
+        Return Process.Start(New ProcessStartInfo("mono", """" & Install.Folder & "vFlashCard.exe""") With {.UseShellExecute = False})
+    End Function
 End Class
