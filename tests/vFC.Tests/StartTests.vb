@@ -34,11 +34,15 @@ Public Class StartTests
     <Fact>
     Public Sub SecondStartLeavesTheRunningProgramAlone()
         Install.Ensure()
-        Dim Started As Date = Date.Now
+        ' The running program listens for the next instances on a pipe named after its build; a
+        ' killed one leaves its pipe behind.
+        Dim Build As String = GetType(vFC.main).Assembly.ManifestModule.ModuleVersionId.ToString("N").Substring(0, 10)
+        Dim Pipes = Function() Directory.GetFiles(Path.GetTempPath, "CoreFxPipe_*" & Build)
+        Array.ForEach(Pipes(), AddressOf File.Delete)
         Using First As Process = StartProgram()
             Try
-                ' The running program listens for the next instances on a pipe of its own.
-                Do Until First.HasExited OrElse Directory.GetFiles(Path.GetTempPath, "CoreFxPipe_*").Any(Function(Pipe) File.GetCreationTime(Pipe) >= Started.AddSeconds(-1))
+                ' The socket listens once its flags say so (Linux's /proc/net/unix).
+                Do Until First.HasExited OrElse File.ReadAllLines("/proc/net/unix").Any(Function(Socket) Socket.EndsWith(Build) AndAlso Socket.Split(" "c)(3) = "00010000")
                     Threading.Thread.Sleep(200)
                 Loop
                 Using Second As Process = StartProgram()
@@ -47,6 +51,8 @@ Public Class StartTests
                 Assert.False(First.HasExited)
             Finally
                 If Not First.HasExited Then First.Kill()
+                First.WaitForExit()
+                Array.ForEach(Pipes(), AddressOf File.Delete)
             End Try
         End Using
     End Sub
