@@ -26,9 +26,10 @@ Public Module Program
     ''' </summary>
     Public Sub InProgram(ByVal Job As String)
         Install.Ensure()
-        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "vFC.Tests.exe") & """ " & Job) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "vFC.Tests.exe") & """ " & Job) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
         Using Child As Process = Process.Start(Info)
             Dim Output = Child.StandardOutput.ReadToEndAsync()
+            Child.StandardError.ReadToEndAsync()
             If Not Child.WaitForExit(120000) Then Child.Kill()
             Child.WaitForExit()
             Dim Failure As String = Output.Result.Substring(Math.Max(0, Output.Result.IndexOf("FAILED: ")))
@@ -56,12 +57,14 @@ Public Module Program
     End Sub
 
     ''' <summary>
-    ''' Writes an encrypted profile of these question/answer pairs into the profiles folder, with
-    ''' the program's own save; returns its path.
+    ''' Writes an encrypted profile of these question/answer pairs (with their empty statistics)
+    ''' into the profiles folder, with the program's own save; returns its path.
     ''' </summary>
     Public Function MakeProfile(ByVal Form As vFC.main, ByVal FileName As String, ParamArray QuestionsAndAnswers As String()) As String
         Dim Ques As XElement = <Ques shuf="0" writ="1"/>
+        Dim Stat As XElement = <Stat fdat="0" date="0" comp="0"><time otim="0" aver="0"/><scor best="-1" aver="-1" wors="-1" tota="0"/></Stat>
         For Index As Integer = 0 To QuestionsAndAnswers.Length \ 2 - 1
+            Stat.Add(<item indx=<%= Index %> corr="0" inco="0" comp="0"><time best="-1" aver="-1" wors="-1" ctot="0" tota="0"/></item>)
             Ques.Add(<item indx=<%= Index %> case="0" type="0" foll="-1" folb="-1" enab="1">
                          <ques><%= QuestionsAndAnswers(Index * 2) %></ques>
                          <answ><%= QuestionsAndAnswers(Index * 2 + 1) %></answ>
@@ -73,7 +76,7 @@ Public Module Program
                                      <Meta><App>vFlash Card</App><Ver>2000</Ver><Min_Ver>2000</Min_Ver><Type>EPF</Type></Meta>
                                      <Spec_0><auth/><name><%= FileName %></name><desc/><cate/><vers/><date/></Spec_0>
                                      <%= Ques %>
-                                     <Stat fdat="0" date="0" comp="0"><time otim="0" aver="0"/><scor best="-1" aver="-1" wors="-1" tota="0"/></Stat>
+                                     <%= Stat %>
                                      <FSta/>
                                  </Root>)
         Dim Folder As String = Form.AppDataSTR & vFC.main.vFC_Path

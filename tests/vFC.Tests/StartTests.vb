@@ -48,7 +48,7 @@ Public Class StartTests
                 Using Second As Process = StartProgram()
                     Assert.True(Second.WaitForExit(20000))
                 End Using
-                Assert.False(First.HasExited)
+                If First.HasExited Then Throw New Exception("FIRST ended: " & First.ExitCode)
             Finally
                 If Not First.HasExited Then First.Kill()
                 First.WaitForExit()
@@ -57,7 +57,13 @@ Public Class StartTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Starts vFlashCard.exe; its output is read off, so that its writes never fail.
+    ''' </summary>
     Private Function StartProgram() As Process
-        Return Process.Start(New ProcessStartInfo("mono", """" & Install.Folder & "vFlashCard.exe""") With {.UseShellExecute = False})
+        Dim Program As Process = Process.Start(New ProcessStartInfo("mono", """" & Install.Folder & "vFlashCard.exe""") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+        Program.StandardOutput.ReadToEndAsync()
+        Program.StandardError.ReadToEndAsync()
+        Return Program
     End Function
 End Class
