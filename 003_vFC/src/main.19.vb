@@ -464,12 +464,13 @@ Partial Public Class main
         Get
             Try
                 LoadFont(fontBytes)
-                ' If loading failed, Families is empty and the index throws; the property then
-                ' returns Nothing, which callers must handle.
-                Return New System.Drawing.Font(Me.PelronorFonts.Families(0), fontSize, fontStyle, GraphicsUnit.Point)
+                ApplyFont = New System.Drawing.Font(Me.PelronorFonts.Families(0), fontSize, fontStyle, GraphicsUnit.Point)
+                If ApplyFont.Height > 0 Then Return ApplyFont
             Catch ex As Exception
-                Return Nothing
             End Try
+            ' Where the private font can't be used (loading failed, or Mono's libgdiplus), the
+            ' installed Garuda family, the font of the resource, is taken.
+            Return New System.Drawing.Font("Garuda", fontSize, fontStyle, GraphicsUnit.Point)
         End Get
     End Property
 

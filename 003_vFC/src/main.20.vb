@@ -14,8 +14,8 @@ Partial Public Class main
             ' A non-empty TSPanel is the only sign that the build below finished. AddRange runs
             ' last, so a build that throws partway leaves the count at zero.
             If TSPanel.Controls.Count > 0 Then
-                ' Full screen is applied only when an already built panel is reused. The first
-                ' build leaves the panel hidden and disabled.
+                ' An already built panel is reset and shown; the first build comes back here
+                ' once its controls are in place.
                 If TsOpenInFullscreen And Not TS_isFull Then TS_FullScreen(True)
                 Try
                     If TS_ExitLB IsNot Nothing Then
@@ -305,12 +305,11 @@ Partial Public Class main
 
                     End With
                     TSPanel.Controls.AddRange(New Control() {TS_ExitLB, TS_RestLB, TestFontPlus, TestFontMinus, TS_FullLB, TS_ImagLB, TS_TextLB, TS_QuesPA, TS_AnswPA, TS_AnswBT, TS_TrueBT, TS_FalsBT})
+                    LoadTestPanel()
                 Catch ex As Exception
                     Console.WriteLine(ex.ToString)
                 End Try
             End If
-            ' On the first build TSPanel is still hidden and disabled, so the text box cannot take
-            ' focus yet.
             TS_AnswTX.Focus()
         Catch ex As Exception
             Console.WriteLine(ex.ToString)

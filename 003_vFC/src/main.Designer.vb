@@ -106,6 +106,8 @@ Partial Public Class main
         Me.TS_QuesST = New Stopwatch()
         Me.TS_FontSampleTimer = New Timer()
         Me.TS_TmpLST = New List(Of Integer)
+        ' A view takes the clicks (Control_MouseClick) while it is enabled: none before it is shown.
+        Me.STPanel.Enabled = False : Me.FSPanel.Enabled = False : Me.IEPanel.Enabled = False
         '
         'main
         '

@@ -27,14 +27,19 @@ Public Module Program
     Public Sub InProgram(ByVal Job As String)
         Install.Ensure()
         Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "vFC.Tests.exe") & """ " & Job) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        Using Child As Process = Process.Start(Info)
-            Dim Output = Child.StandardOutput.ReadToEndAsync()
-            Child.StandardError.ReadToEndAsync()
-            If Not Child.WaitForExit(120000) Then Child.Kill()
-            Child.WaitForExit()
-            Dim Failure As String = Output.Result.Substring(Math.Max(0, Output.Result.IndexOf("FAILED: ")))
-            Assert.True(Child.ExitCode = 0, Failure)
-        End Using
+        ' On a busy machine Mono now and then fails to open the X display: that child starts again.
+        For Attempt As Integer = 1 To 3
+            Using Child As Process = Process.Start(Info)
+                Dim Output = Child.StandardOutput.ReadToEndAsync()
+                Child.StandardError.ReadToEndAsync()
+                If Not Child.WaitForExit(120000) Then Child.Kill()
+                Child.WaitForExit()
+                Dim Failure As String = Output.Result.Substring(Math.Max(0, Output.Result.IndexOf("FAILED: ")))
+                If Attempt < 3 AndAlso Failure.Contains("Could not open display") Then Continue For
+                Assert.True(Child.ExitCode = 0, Failure)
+                Exit For
+            End Using
+        Next
     End Sub
 
     ''' <summary>
