@@ -57,8 +57,8 @@ Partial Public Class main
                     End With
                     ' The field and label are changed before this write. If the registry write
                     ' throws, the Catch logs it and the new state stays in memory without being
-                    ' saved. The value written is _fsHighlight, stored as a DWord named ST_HLit.
-                    Microsoft.Win32.Registry.SetValue(vFcRegistryConfig, "ST_HLit", _fsHighlight, RegistryValueKind.DWord)
+                    ' saved.
+                    Microsoft.Win32.Registry.SetValue(vFcRegistryConfig, "ST_HLit", ST_HLit, RegistryValueKind.DWord)
                 Else
                     Console.WriteLine("ST_HLight - Aborted")
                 End If
@@ -97,8 +97,8 @@ Partial Public Class main
     End Property
 #End Region
     ''' <summary>
-    ''' The first call builds the panel and leaves it hidden and disabled. A later call finds
-    ''' children in STPanel and shows it. STPanel must already be assigned, because this check runs
+    ''' The first call builds the panel hidden and disabled, then calls again: a call that finds
+    ''' children in STPanel shows it. STPanel must already be assigned, because this check runs
     ''' outside the Try.
     ''' </summary>
     Protected Friend Sub Load_STPanel()
@@ -490,6 +490,7 @@ Partial Public Class main
                     ST_SearSB,
                     VPST_Edit
                      })
+                Load_STPanel()
 
             Catch ex As Exception : Console.WriteLine(ex.ToString) : End Try
         End If

@@ -228,7 +228,7 @@ Partial Public Class main
                 ' find their attributes.
                 If IsTestSlotNull("Stat") Then
                     With TestSlot.Root
-                        .Add(<Stat comp="0" fdate=<%= TS_DateST %>>
+                        .Add(<Stat comp="0" fdat=<%= TS_DateST %>>
                                  <time otim="0" aver="0"></time>
                                  <scor best="0" wors="0" aver="0" tota="0"></scor>
                              </Stat>)

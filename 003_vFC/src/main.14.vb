@@ -55,6 +55,8 @@ Partial Public Class main
 						Next
 					End If
 					For Each xl As XElement In TestSlot.Root.Element("Stat").Elements
+						' The questions' own figures were reset above, by mode.
+						If xl.Name = "item" Then Continue For
 						With xl
 							'General
 							.SetAttributeValue("corr", "0")
@@ -75,7 +77,7 @@ Partial Public Class main
 						End With
 					Next
 				End With
-				Me.StatResetFullStats(index, StatResetMode.Full)
+				Me.StatResetFullStats(index, mode)
 				' Reload so the display reflects the changed XML.
 				ST_LoadSlot()
 			End If

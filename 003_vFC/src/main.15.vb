@@ -75,9 +75,7 @@ Partial Public Class main
 					FS_VL_Uans.Width = Microsoft.Win32.Registry.GetValue(vFcRegistryConfig, "FS_VL_Uans", 175)
 					FS_VL_Corr.Width = Microsoft.Win32.Registry.GetValue(vFcRegistryConfig, "FS_VL_Corr", 60)
 					FS_VL_Elap.Width = Microsoft.Win32.Registry.GetValue(vFcRegistryConfig, "FS_VL_Elap", 75)
-					' Registry value names are not case-sensitive, so this reads the "FS_VL_Order"
-					' value written by FS_SaveState.
-					Me.FullStatColumnOrder.Width = Microsoft.Win32.Registry.GetValue(vFcRegistryConfig, "FS_VL_order", 40)
+					Me.FullStatColumnOrder.Width = Microsoft.Win32.Registry.GetValue(vFcRegistryConfig, "FS_VL_Order", 40)
 				Catch ex As System.Exception
 					FS_VL_Indx.Width = 29
 					FS_VL_Ques.Width = 220

@@ -110,7 +110,7 @@ Partial Public Class main
                             Dim BestTime As Long = Convert.ToInt64(xmlEl.Attribute("otim").Value)
                             For Each point As XElement In TestSlot.Root.Element("Stat").Elements
                                 If point.Name = "item" Then
-                                    If Convert.ToInt32(xmlEl.Attribute("indx").Value) = index Then
+                                    If Convert.ToInt32(point.Attribute("indx").Value) = index Then
                                         Dim tmpFSS_best As Long = Convert.ToInt64(point.Element("time").Attribute("best").Value)
                                         Dim tmpFSS_wors As Long = Convert.ToInt64(point.Element("time").Attribute("wors").Value)
                                         Try
@@ -262,7 +262,7 @@ Partial Public Class main
                                 Dim BestTime As Long = Convert.ToInt64(xmlEl.Attribute("otim").Value)
                                 For Each point As XElement In TestSlot.Root.Element("Stat").Elements
                                     If point.Name = "item" Then
-                                        If Convert.ToInt32(xmlEl.Attribute("indx").Value) = index Then
+                                        If Convert.ToInt32(point.Attribute("indx").Value) = index Then
                                             With FS_qTimIN
                                                .Text &= ControlChars.NewLine
                                             End With

@@ -55,7 +55,7 @@ Partial Public Class main
         Me.QA_TrueMI = New MenuItem() : Me.QA_FalsMI = New MenuItem()
         Me.QA_List = New List(Of Integer)
         ' Statistics
-        Me.STPanel = New Panel()
+        Me.STPanel = New Panel() With {.Enabled = False}
         Me.ST_SearSB = New Search()
         Me.ST_SearCM = New ContextMenu()
         Me.MI_STCase = New MenuItem() : Me.MI_STExact = New MenuItem()
@@ -70,7 +70,7 @@ Partial Public Class main
         Me.ST_qcElLB = New Label() : Me.ST_qcElIN = New Label() : Me.ST_qScoLB = New Label() : Me.ST_qIncLB = New Label()
         Me.ST_qTimLB = New Label() : Me.ST_qTimIN = New Label()
         ' Full statistics
-        Me.FSPanel = New Panel()
+        Me.FSPanel = New Panel() With {.Enabled = False}
         Me.FS_SearSB = New Search()
         Me.FS_SearCM = New ContextMenu()
         Me.MI_FSCase = New MenuItem() : Me.MI_FSExact = New MenuItem()
