@@ -5,8 +5,11 @@ Imports System.IO
 
 Namespace Launcher
 Public Module Launcher_Module
-    Public Pelronor_Red As Color = Color.FromArgb(8985116)
-    Public Pelronor_Green As Color = Color.FromArgb(31026)
+    ''' <summary>
+    ''' Opaque: the RGB values alone carry alpha 0, which text drawn with GDI+ (as under Mono) doesn't show.
+    ''' </summary>
+    Public Pelronor_Red As Color = Color.FromArgb(255, Color.FromArgb(8985116))
+    Public Pelronor_Green As Color = Color.FromArgb(255, Color.FromArgb(31026))
     ''' <summary>
     ''' Read once when the module is first used. The default folder applies only when the CoreSTR
     ''' value is absent, and the fonts folder is appended after a separator.
@@ -173,6 +176,23 @@ L0:
 
 
     ''' <summary>
+    ''' The processes of the program Name, as Process.GetProcessesByName finds them. Under Mono every
+    ''' other program it runs is named after the runtime ("mono-sgen"), so there the processes whose
+    ''' command line runs Name.exe count too.
+    ''' </summary>
+    Public Function ProcessesByName(ByVal Name As String) As Process()
+        Dim Found As New List(Of Process)(Process.GetProcessesByName(Name))
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return Found.ToArray
+        For Each Other As Process In Process.GetProcesses
+            Try
+                If Other.ProcessName.StartsWith("mono") AndAlso File.ReadAllText("/proc/" & Other.Id & "/cmdline").Split(ChrW(0)).Any(Function(Arg) Path.GetFileName(Arg) = Name & ".exe") Then Found.Add(Other)
+            Catch ex As Exception
+            End Try
+        Next
+        Return Found.ToArray
+    End Function
+
+    ''' <summary>
     ''' The configuration dialogs' Control_MouseHover: DescriptionLB shows the description that the
     ''' dialog keeps for the control (its field "Name_Des" or "NameDes"), and with Pictures an image
     ''' button gets the _Hover picture of the one Control_MouseLeave puts back.
@@ -208,6 +228,8 @@ L0:
             Options,
             New Web_Label With {.Name = "ResetBTN", .Text = "Reset", .Location = New Point(350, 104), .TextAlign = ContentAlignment.MiddleCenter},
             New Label With {.Name = "DescriptionLB", .AutoEllipsis = True, .BackColor = Color.Transparent, .ForeColor = Description_Clr, .Location = New Point(12, 130), .Size = New Size(445, 35), .TextAlign = ContentAlignment.MiddleCenter}}
+        ' The page is laid out in the designer's client size, which font scaling (Mono's) may shrink.
+        Dialog.ClientSize = New Size(469, 174)
         For Each Item As Control In Page
             If TypeOf Item Is CheckBox Then
                 Item.AutoSize = True
