@@ -12,6 +12,18 @@ Partial Public Class main
     Private WebLNK() As String
     Private hc_shown As Boolean
 
+    ''' <summary>
+    ''' Fills the Eboard menu once the window has loaded (main_Load), after the quiz view whose
+    ''' full-screen button names the menu's full-screen item is built (hidden). The menu is the
+    ''' window's context menu, so that its shortcuts (F1, F2, F11) work in the whole window.
+    ''' </summary>
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        MyBase.OnLoad(e)
+        If TSPanel.Controls.Count = 0 Then LoadTestPanel() : DisengageTestPanel()
+        EB_engageContext()
+        Me.ContextMenu = PelronorCon
+    End Sub
+
     Private Sub EB_PM_Click()
         ProfManage()
     End Sub

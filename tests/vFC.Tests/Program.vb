@@ -21,12 +21,12 @@ Public Module Program
     End Function
 
     ''' <summary>
-    ''' Runs Job ("Class.Method" of this assembly) in a child process; fails with its output when
-    ''' the job fails.
+    ''' Runs Job ("Class.Method" of this assembly) in a child process, with these command-line
+    ''' switches after it; fails with its output when the job fails.
     ''' </summary>
-    Public Sub InProgram(ByVal Job As String)
+    Public Sub InProgram(ByVal Job As String, ParamArray Switches As String())
         Install.Ensure()
-        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "vFC.Tests.exe") & """ " & Job) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "vFC.Tests.exe") & """ " & Job & " " & String.Join(" ", Switches)) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
         Using Child As Process = Process.Start(Info)
             Dim Output = Child.StandardOutput.ReadToEndAsync()
             Child.StandardError.ReadToEndAsync()

@@ -10,7 +10,8 @@ Namespace My
             My.Forms.main.Critical_ComponentSearch()
             My.Forms.main.SingleInstance("vFlashCard", True)
             My.Forms.main.CurrentViewPanel = My.Forms.main.VP_Que
-            If e.CommandLine.Count > 0 Then
+            ' A switch (/la, /hc, /co: args) names no profile.
+            If e.CommandLine.Count > 0 AndAlso Not e.CommandLine.Item(0).StartsWith("/") Then
                 Dim ProfilePath As String = e.CommandLine.Item(0).ToString
                 ' Directory part of the argument without its trailing backslash, e.g.
                 ' "C:\Packs\a.epf" gives "C:\Packs".
