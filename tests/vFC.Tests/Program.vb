@@ -21,25 +21,20 @@ Public Module Program
     End Function
 
     ''' <summary>
-    ''' Runs Job ("Class.Method" of this assembly) in a child process; fails with its output when
-    ''' the job fails.
+    ''' Runs Job ("Class.Method" of this assembly) in a child process, with these command-line
+    ''' switches after it; fails with its output when the job fails.
     ''' </summary>
-    Public Sub InProgram(ByVal Job As String)
+    Public Sub InProgram(ByVal Job As String, ParamArray Switches As String())
         Install.Ensure()
-        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "vFC.Tests.exe") & """ " & Job) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        ' On a busy machine Mono now and then fails to open the X display: that child starts again.
-        For Attempt As Integer = 1 To 3
-            Using Child As Process = Process.Start(Info)
-                Dim Output = Child.StandardOutput.ReadToEndAsync()
-                Child.StandardError.ReadToEndAsync()
-                If Not Child.WaitForExit(120000) Then Child.Kill()
-                Child.WaitForExit()
-                Dim Failure As String = Output.Result.Substring(Math.Max(0, Output.Result.IndexOf("FAILED: ")))
-                If Attempt < 3 AndAlso Failure.Contains("Could not open display") Then Continue For
-                Assert.True(Child.ExitCode = 0, Failure)
-                Exit For
-            End Using
-        Next
+        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "vFC.Tests.exe") & """ " & Job & " " & String.Join(" ", Switches)) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using Child As Process = Process.Start(Info)
+            Dim Output = Child.StandardOutput.ReadToEndAsync()
+            Child.StandardError.ReadToEndAsync()
+            If Not Child.WaitForExit(120000) Then Child.Kill()
+            Child.WaitForExit()
+            Dim Failure As String = Output.Result.Substring(Math.Max(0, Output.Result.IndexOf("FAILED: ")))
+            Assert.True(Child.ExitCode = 0, Failure)
+        End Using
     End Sub
 
     ''' <summary>
