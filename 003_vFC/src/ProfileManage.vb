@@ -218,11 +218,11 @@ Public Class ProfileManage
                                     ' Only the file name is stored, without the profiles folder.
                                     ' It is added here, in step with the row, so PM_ProfList(i)
                                     ' always belongs to row i + 1.
-                                    PM_ProfList.Add(foundfile.Replace(main.AppDataSTR & "\Pelronor\vFlash Card\2.0\Profiles\", ""))
+                                    PM_ProfList.Add(Path.GetFileName(foundfile))
                                     ' The AutoLoad value is a bare file name, with "n/a" meaning
                                     ' none. The matching row is drawn in bold to mark it as the
                                     ' start-up profile.
-                                    If Registry.GetValue(main.RegSTR, "AutoLoad", "n/a").ToString = foundfile.Replace(main.AppDataSTR & "\Pelronor\vFlash Card\2.0\Profiles\", "") Then
+                                    If Registry.GetValue(main.RegSTR, "AutoLoad", "n/a").ToString = Path.GetFileName(foundfile) Then
                                         PM_ListNewItem.Font = New Font("Arial", 8.25, FontStyle.Bold, GraphicsUnit.Point)
                                     End If
                                     PM_ViewList.Items.Add(PM_ListNewItem)

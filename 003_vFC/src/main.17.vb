@@ -24,15 +24,14 @@ Partial Public Class main
     Dim IE_CateTX As TextBox
     Dim IE_VersNU As NumericUpDown
     Dim IE_DateDP As DateTimePicker
-    Private IE_NameTX_Def, IE_AuthTX_Def, IE_CateTX_Def, IE_DescTX_Def As String
+    Private IE_NameTX_Def As String = "Question Pack Name", IE_AuthTX_Def As String = "Question Pack Author", IE_CateTX_Def As String = "Question Pack Category", IE_DescTX_Def As String = "Question Pack Description"
 
 #End Region
 
     Protected Friend Sub Load_IEPanel()
         ' A non-empty Controls collection is the only sign that the panel was already built,
         ' because the controls are added as the last step of the build branch. The first call
-        ' builds the panel and leaves it hidden and disabled. Only a later call shows and enables
-        ' it.
+        ' builds the panel, then shows and enables it as a later call does.
         If IEPanel.Controls.Count > 0 Then
             With IEPanel : .Enabled = True : .Visible = True : End With
             OptionStates_Panel(IEPanel)
@@ -296,6 +295,7 @@ Partial Public Class main
 
             IE_ImPanel_Load()
             IEPanel.Controls.AddRange({IE_ImpoLB, IE_ImpoBT, IE_IQP1BT, IE_ImQPBT, IE_ExpoLB, IE_ExpoBT, IE_ExQPBT, IE_ImPanel, IE_ExPanel})
+            Load_IEPanel()
         End If
     End Sub
     ''' <summary>

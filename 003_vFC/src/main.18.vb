@@ -28,7 +28,7 @@ Partial Public Class main
     Private IE_ImDeLB As Label
     Private IE_INameTX, IE_IDescTX, IE_IAuthTX, IE_ICateTX, _
         IE_IDateTX, IE_IVersTX As TextBox
-    Private IE_INameTX_Def, IE_IAuthTX_Def, IE_ICateTX_Def, IE_IDescTX_Def As String
+    Private IE_INameTX_Def As String = "Question Pack Name", IE_IAuthTX_Def As String = "Question Pack Author", IE_ICateTX_Def As String = "Question Pack Category", IE_IDescTX_Def As String = "Question Pack Description"
 
     ''' <summary>
     ''' Opens a question pack file. Zip packs always go to IE_ImportQPk1_Action, which receives
@@ -82,7 +82,7 @@ Partial Public Class main
                 If profileFile.EndsWith(".epf") Then
                     ' GetFiles returns full paths. Stripping the folder leaves bare names such as
                     ' Profile_2.epf, which is the form the check below compares against.
-                    Call appData.Add(profileFile.Replace(Me.AppDataSTR & vFC_Path, ""))
+                    Call appData.Add(IO.Path.GetFileName(profileFile))
                     FileAMOUNT += 1
                 End If
             Next
@@ -181,10 +181,9 @@ Partial Public Class main
                                 Call Spec_0.Add(New XElement("cate", QPC))
                                 Call Spec_0.Add(New XElement("vers", QPV))
                                 Call Spec_0.Add(New XElement("date", QPD))
-                                ' NewSC is TestSlot's own root, not a copy, so every edit below
-                                ' also changes the loaded pack in memory. After export it keeps
-                                ' the new details and the cleared statistics.
-                                Dim NewST As XElement = Spec_0, NewSC As XElement = .Root
+                                ' NewSC is a copy of TestSlot's root, so the edits below leave the
+                                ' loaded profile's details and statistics as they are.
+                                Dim NewST As XElement = Spec_0, NewSC As XElement = New XElement(.Root)
                                 ' Spec_0 must already exist under the root. If it does not,
                                 ' Element returns Nothing and this call throws. The catch only
                                 ' logs, so no file is written. The new Spec_0 is appended, so it
@@ -197,7 +196,7 @@ Partial Public Class main
                                         Call .SetAttributeValue("date", "0")
                                         Call .SetAttributeValue("comp", "0")
 
-                                        For Each item As XElement In TestSlot.Root.Element("Stat").Elements()
+                                        For Each item As XElement In NewSC.Element("Stat").Elements()
 
                                             '' Items
                                             If item.Name = "item" Then
@@ -222,7 +221,7 @@ Partial Public Class main
                                         ' A second pass over the same children of Stat resets the
                                         ' direct time and scor elements. The item elements were
                                         ' handled in the loop above.
-                                        For Each Item As XElement In TestSlot.Root.Element("Stat").Elements()
+                                        For Each Item As XElement In NewSC.Element("Stat").Elements()
 
                                             With Item
 
@@ -266,10 +265,9 @@ Partial Public Class main
                                 End If
 
                                 Call NewSC.Save(QPSave.FileName & "5")
-                                ' Encrypts TestSlot after the edits above, since NewSC is its
-                                ' root.
+                                ' Encrypts the edited copy.
                                 Call Microsoft.VisualBasic.FileIO.FileSystem.WriteAllText(QPSave.FileName, _
-                                    EF_Encrypt_1000(TestSlot.ToString(), EPF_EncryptPASS_1000, EPF_EncryptSALT_1000, 128) & "_1000", False)
+                                    EF_Encrypt_1000(NewSC.ToString(), EPF_EncryptPASS_1000, EPF_EncryptSALT_1000, 128) & "_1000", False)
                             End With
                         End If
                     End With
@@ -478,7 +476,7 @@ Partial Public Class main
                         ' nothing. The preview stays as it was and no message appears.
                         If .Element("Meta").Element("App").Value = Me.ProductName Then
 
-                            If Integer.Parse(.Element("Meta").Element("Min_Ver").Value) >= Me.ProductVersion.Replace(".", "") Then
+                            If Integer.Parse(Me.ProductVersion.Replace(".", "")) >= Integer.Parse(.Element("Meta").Element("Min_Ver").Value) Then
 
                                 If .Element("Meta").Element("Type").Value = "EPF" Then
 

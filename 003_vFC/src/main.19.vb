@@ -86,7 +86,8 @@ Partial Public Class main
 
                     If Integer.TryParse(QCountValue, Nothing) Then
 
-                        ProfileManage.PM_ProfileName(True, Nothing)
+                        ' A cancelled name prompt ends the import; the Finally blocks clean up.
+                        If ProfileManage.PM_ProfileName(True, Nothing) <> Windows.Forms.DialogResult.OK Then Exit Sub
 
                         '/ ==|== Build XML file ==|== /
 
@@ -288,14 +289,15 @@ Partial Public Class main
                         Dim ProfileFile As String
                         ' The same profile number names the file here and the registry value
                         ' below, so both must stay in step.
-                        ProfileFile = AppDataSTR & "\Pelronor\vFlash Card\2.0\Profiles\Profile_" & Me.IE_NextProfileINT & ".epf"
+                        Dim ProfileNumber As Integer = Me.IE_NextProfileINT
+                        ProfileFile = AppDataSTR & "\Pelronor\vFlash Card\2.0\Profiles\Profile_" & ProfileNumber & ".epf"
 
                         ' The "_1000" suffix is appended after the encrypted text, outside the
                         ' encrypted part.
                         My.Computer.FileSystem.WriteAllText(ProfileFile, EF_Encrypt_1000(xd.ToString, EPF_EncryptPASS_1000, EPF_EncryptSALT_1000, 128) & "_1000", False)
                         ' The registry entry is written only after the encrypted file, so a failed
                         ' write leaves no registered profile.
-                        Registry.SetValue(Me.RegSTR_Profile, CStr(Me.IE_NextProfileINT), IE_QPk1_Name, RegistryValueKind.String)
+                        Registry.SetValue(Me.RegSTR_Profile, CStr(ProfileNumber), IE_QPk1_Name, RegistryValueKind.String)
 
                         If ShowPM = True Then ProfManage()
 

@@ -55,7 +55,7 @@ Partial Public Class main
         Me.QA_TrueMI = New MenuItem() : Me.QA_FalsMI = New MenuItem()
         Me.QA_List = New List(Of Integer)
         ' Statistics
-        Me.STPanel = New Panel()
+        Me.STPanel = New Panel() With {.Enabled = False}
         Me.ST_SearSB = New Search()
         Me.ST_SearCM = New ContextMenu()
         Me.MI_STCase = New MenuItem() : Me.MI_STExact = New MenuItem()
@@ -70,7 +70,7 @@ Partial Public Class main
         Me.ST_qcElLB = New Label() : Me.ST_qcElIN = New Label() : Me.ST_qScoLB = New Label() : Me.ST_qIncLB = New Label()
         Me.ST_qTimLB = New Label() : Me.ST_qTimIN = New Label()
         ' Full statistics
-        Me.FSPanel = New Panel()
+        Me.FSPanel = New Panel() With {.Enabled = False}
         Me.FS_SearSB = New Search()
         Me.FS_SearCM = New ContextMenu()
         Me.MI_FSCase = New MenuItem() : Me.MI_FSExact = New MenuItem()
@@ -88,7 +88,7 @@ Partial Public Class main
         Me.FS_qTimLB = New Label() : Me.FS_qTimIN = New Label() : Me.FS_qTimLS = New Label() : Me.FS_qCorLB = New Label()
         Me.FS_qCorIN = New Label() : Me.FS_qCasLB = New Label() : Me.FS_qCasIN = New Label()
         ' Import and export
-        Me.IEPanel = New Panel()
+        Me.IEPanel = New Panel() With {.Enabled = False}
         Me.IE_ImpoLB = New Label() : Me.IE_ExpoLB = New Label() : Me.IE_ExDeLB = New Label() : Me.IE_ImDeLB = New Label()
         Me.IE_ExPanel = New Panel() : Me.IE_ImPanel = New Panel()
         Me.IE_NameTX = New TextBox() : Me.IE_DescTX = New TextBox() : Me.IE_AuthTX = New TextBox() : Me.IE_CateTX = New TextBox()

@@ -9,10 +9,7 @@ Public Class StartTests
         Dim Form As vFC.main = Nothing
         Assert.Empty(Dialogs.Answering(DialogResult.OK, Sub() Form = Startup()))
         Assert.Equal(Install.Folder, Form.CoreSTR)
-        Dim Manager As Boolean
-        AddHandler Application.Idle, Sub() Manager = Manager Or Application.OpenForms.OfType(Of vFC.ProfileManage).Any
-        Dialogs.Answering(DialogResult.Cancel, Sub() Form.Show())
-        Assert.True(Manager)
+        Assert.Equal({"vFlash Card - Profile Manager"}, Dialogs.Answering(DialogResult.Cancel, Sub() Form.Show()))
         Assert.Null(Form.CurrentProfile)
     End Sub
 

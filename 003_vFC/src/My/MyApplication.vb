@@ -12,10 +12,10 @@ Namespace My
             My.Forms.main.CurrentViewPanel = My.Forms.main.VP_Que
             If e.CommandLine.Count > 0 Then
                 Dim ProfilePath As String = e.CommandLine.Item(0).ToString
-                ' Directory part of the argument without its trailing backslash, e.g.
-                ' "C:\Packs\a.epf" gives "C:\Packs".
-                Dim ProfileDirectory As String = ProfilePath.Substring(0, ProfilePath.LastIndexOf("\"))
-                If Not ProfileDirectory = My.Forms.main.AppDataSTR & "\Pelronor\vFlash Card\2.0\Profiles\" Then
+                ' Full directory of the argument, e.g. "C:\Packs\a.epf" gives "C:\Packs"; a profile
+                ' from the profiles folder is loaded as it is, and a switch such as "/co" is left to args().
+                Dim ProfileDirectory As String = Path.GetDirectoryName(Path.GetFullPath(ProfilePath))
+                If Not ProfileDirectory = Path.GetDirectoryName(Path.GetFullPath(My.Forms.main.AppDataSTR & Global.vFC.main.vFC_Path)) AndAlso Text.RegularExpressions.Regex.IsMatch(ProfilePath, ".epf?$", Text.RegularExpressions.RegexOptions.IgnoreCase) Then
                     If System.Windows.Forms.MessageBox.Show("Would you like to Import the Question Pack?", My.Forms.main.ProductName, Windows.Forms.MessageBoxButtons.YesNo, Windows.Forms.MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
                         Try
                             With My.Forms.main
