@@ -312,12 +312,12 @@ Partial Public Class main
     End Sub
 
     ''' <summary>
-    ''' This needs the buttons to exist already, because an unbuilt button casts to Nothing and
-    ''' there is no Try here. Leaving the question pack view falls back to the question view.
+    ''' The export buttons exist once the view has been built (Load_IEPanel). Leaving the question
+    ''' pack view falls back to the question view.
     ''' </summary>
     Protected Friend Sub IE_TestSlot_Null()
         IE_ExQP = False : IE_ImQP = False
-        CType(IE_ExpoBT, Label).Enabled = False : CType(IE_ExQPBT, Label).Enabled = False
+        If IE_ExpoBT IsNot Nothing Then CType(IE_ExpoBT, Label).Enabled = False : CType(IE_ExQPBT, Label).Enabled = False
         If CurrentViewPanel Is VP_QPk Then CurrentViewPanel = VP_Que
     End Sub
 

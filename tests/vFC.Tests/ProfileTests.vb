@@ -44,6 +44,9 @@ Public Class ProfileTests
         Dim Form As vFC.main = Fresh()
         Dim Location As String = MakeProfile(Form, "Profile_0.epf", "Q", "A")
         Registry.SetValue(Form.RegSTR, "AutoLoad", "Profile_0.epf")
+        Form.CurrentProfile = Location
+        Form.Load_Profile(Location)
+        Form.CurrentViewPanel = Form.TestViewPanel
         Dim Manager As vFC.ProfileManage = OpenManager()
         Manager.PM_ViewList.Items(0).Selected = True
         Replying(Sub() Click(Part(Manager, "PM_ARenLB")), Naming("Botany"))
@@ -57,6 +60,9 @@ Public Class ProfileTests
         Assert.False(File.Exists(Location))
         Assert.Empty(Manager.PM_ViewList.Items)
         Assert.Equal("n/a", Registry.GetValue(Form.RegSTR, "AutoLoad", Nothing))
+        ' Every view lets go of the profile: the quiz gives way to the questions.
+        Assert.Null(Form.CurrentProfile)
+        Assert.Same(Form.VP_Que, Form.CurrentViewPanel)
     End Sub
 
     <Fact>
