@@ -88,7 +88,7 @@ Partial Public Class main
         Me.FS_qTimLB = New Label() : Me.FS_qTimIN = New Label() : Me.FS_qTimLS = New Label() : Me.FS_qCorLB = New Label()
         Me.FS_qCorIN = New Label() : Me.FS_qCasLB = New Label() : Me.FS_qCasIN = New Label()
         ' Import and export
-        Me.IEPanel = New Panel()
+        Me.IEPanel = New Panel() With {.Enabled = False}
         Me.IE_ImpoLB = New Label() : Me.IE_ExpoLB = New Label() : Me.IE_ExDeLB = New Label() : Me.IE_ImDeLB = New Label()
         Me.IE_ExPanel = New Panel() : Me.IE_ImPanel = New Panel()
         Me.IE_NameTX = New TextBox() : Me.IE_DescTX = New TextBox() : Me.IE_AuthTX = New TextBox() : Me.IE_CateTX = New TextBox()
