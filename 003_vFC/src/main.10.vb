@@ -169,12 +169,12 @@ Partial Public Class main
             ' "Ques/item[@indx=5]".
             Dim Xquery As XElement = XPathSelectElement(testSlot.FirstNode, "Ques/item[@indx=" & q.Index & "]")
 
-            Xquery.SetAttributeValue("case", CInt(q.CaseSensitive))
+            Xquery.SetAttributeValue("case", Convert.ToInt32(q.CaseSensitive))
             Xquery.SetAttributeValue("type", q.Type) 'the questionType is set, return types can be altered later in here to support potential return type support
 
-            ' q.Follows is always replaced by the editor's follow choice here, so the value q came
-            ' in with is ignored.
-            q.Follows = QaFollowingInt
+            ' The editor's follow choice replaces q.Follows once one is made or cleared; with none
+            ' (-1, not cleared) the question keeps the one it has.
+            If QaFollowingInt <> -1 OrElse qaModifiedFollow Then q.Follows = QaFollowingInt
             Xquery.SetAttributeValue("foll", q.Follows) 'card's Question Following reference is set
             Xquery.SetAttributeValue("folb", q.FollowedBy) 'card's Question followed by, if any is set
 
@@ -223,11 +223,11 @@ Partial Public Class main
             Xquery.SetElementValue("ques", q.Question)
             Xquery.SetElementValue("answ", q.Answer)
 
-            Dim AcceptableAnswers As String = q.AcceptableAnswers
+            Dim AcceptableAnswers As String = If(q.AcceptableAnswers, "")
 
-            ' The placeholder is matched in any letter case and stored as empty, so it never
-            ' reaches the profile as an accepted answer.
-            If q.AcceptableAnswers.ToLower = PlaceholderAccetableAnswer.ToLower Then AcceptableAnswers = ""
+            ' The placeholder (QaEdit leaves Nothing for it) is matched in any letter case and
+            ' stored as empty, so it never reaches the profile as an accepted answer.
+            If AcceptableAnswers.ToLower = PlaceholderAccetableAnswer.ToLower Then AcceptableAnswers = ""
 
             Xquery.SetElementValue("acan", AcceptableAnswers)
 
@@ -236,8 +236,8 @@ Partial Public Class main
 
             StatReset(-1, StatResetMode.Full, False, False)
 
-            ' Cleared so that a later save writes foll -1 unless a follow target is chosen again.
-            QaFollowingInt = -1
+            ' Cleared so that a later save keeps the question's link unless another is chosen.
+            QaFollowingInt = -1 : qaModifiedFollow = False
             HardSave()
 
             HardReload()
@@ -463,8 +463,7 @@ Partial Public Class main
     ''' <summary>
     ''' Loads the item whose indx equals index into CurrentQuestionDetails. The old value moves to
     ''' PreviousQuestionDetails even when the lookup fails. Returns False for -1, an index not below
-    ''' the item count, or no matching indx. Image fields are not read and keep their earlier
-    ''' values.
+    ''' the item count, or no matching indx.
     ''' </summary>
     Protected Friend Function QuestionSelect(ByVal index As Integer) As Boolean
 
@@ -488,6 +487,7 @@ Partial Public Class main
                                 CurrentQuestionDetails.Question = .Element("ques").Value
                                 CurrentQuestionDetails.Answer = .Element("answ").Value
                                 CurrentQuestionDetails.AcceptableAnswers = .Element("acan").Value
+                                CurrentQuestionDetails.ImageSource = CStr(.Element("img").Attribute("src")) : CurrentQuestionDetails.ImageType = CStr(.Element("img").Attribute("type"))
                                 returnValue = True
                             End With
                             Exit For

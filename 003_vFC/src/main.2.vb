@@ -312,6 +312,7 @@ Partial Public Class main
 
                         QA_AcAnLB.Text = PlaceholderAccetableAnswer
                         QA_AcAnTX.Text = PlaceholderAccetableAnswer
+                        CurrentQuestionDetails.Answer = QA_AnswTX.Text : CurrentQuestionDetails.AcceptableAnswers = Nothing
                     End If
                 End If
             ElseIf STPanel.Enabled = True Then

@@ -240,6 +240,7 @@ Partial Public Class main
                                     If Not .Text = "True" And Not .Text = "False" Then .Text = "True"
                                 End With
                                 CType(QA_AcAnLB, Label).Text = PlaceholderAccetableAnswer : QA_AcAnTX.Text = PlaceholderAccetableAnswer
+                                QA_AnswTX.Text = QA_AnswLB.Text : CurrentQuestionDetails.Answer = QA_AnswTX.Text : CurrentQuestionDetails.AcceptableAnswers = Nothing
                             End If
                             Me.Item_QType = .SelectedIndex
                             Me.CurrentQuestionDetails.Type = .SelectedIndex

@@ -275,6 +275,7 @@ WritePlaceholders:
                     Using imgIn As Bitmap = Bitmap.FromFile(QA_QTyp_IMG_Dialog.FileName)
                         imgSrc = Convert.ToBase64String(GetByteArrayFromImage(imgIn))
                         imgSrcType = QA_QTyp_IMG_Dialog.FileName.Substring(QA_QTyp_IMG_Dialog.FileName.LastIndexOf(".") + 1)
+                        CurrentQuestionDetails.ImageSource = imgSrc : CurrentQuestionDetails.ImageType = imgSrcType
                     End Using
                 End With
                 ' Set only when OK is pressed, so cancelling keeps the earlier picture.

@@ -320,25 +320,11 @@ Partial Public Class main
                 Exit Sub
             End If
             If TestSlot IsNot Nothing Then
-                ' itm.Index is the row's position in the ListView.
-                For Each itm As ListViewItem In viewList.SelectedItems
-
-                    Console.WriteLine(itm.Index)
-                    For Each elem In TestSlot.Root.Element("Ques").Elements.ToList
-                        If elem.Attribute("foll").Value = itm.Index Then
-                            elem.SetAttributeValue("foll", "-1")
-                            Exit For
-                        End If
-                    Next
-                    ' Questions are matched by text, not position. The second column's text is
-                    ' used as a regex pattern, so every question whose text contains a match is
-                    ' removed.
-                    For Each xElem In TestSlot.Root.Element("Ques").Elements
-                        If Regex.IsMatch(xElem.Element("ques").Value.ToString(), itm.SubItems(1).Text.ToString(), RegexOptions.ExplicitCapture) Then
-                            xElem.Remove()
-                        End If
-                    Next
-
+                ' Each row's question goes by its number (column 1), as a single delete does, the
+                ' highest first: the numbers of the rows still to go stay valid while the questions
+                ' after each deleted one move up, and their links and statistics follow.
+                For Each Number As Integer In viewList.SelectedItems.Cast(Of ListViewItem).Select(Function(itm) CInt(itm.SubItems(1).Text)).OrderByDescending(Function(N) N).ToList
+                    DeleteQuestion(Number - 1, False)
                 Next
                 PromptHardSave()
                 HardReload()

@@ -57,14 +57,16 @@ Partial Public Class main
                                     QA_DeleLB.Text = "Delete"
                                     ViewToolTip.SetToolTip(QA_DeleLB, "Delete Question")
                                     ViewToolTip.SetToolTip(QA_ToggLB, "")
-                                ' Delete and stats act on one question, so they are off for a
-                                ' multi-selection. Toggle stays on because the ListView overload
-                                ' of ToggleEnabled flips every selected item.
+                                ' Stats act on one question, so they are off for a
+                                ' multi-selection. Delete and Toggle stay on: DeleteQuestions
+                                ' removes, and the ListView overload of ToggleEnabled flips, every
+                                ' selected item.
                                 Case Is > 1
-                                    QA_DeleLB.Enabled = False
+                                    QA_DeleLB.Enabled = True
                                     QA_ToggLB.Enabled = True
                                     QA_StatLB.Enabled = False
                                     'SET TOOLTIPS AND TEXT
+                                    ViewToolTip.SetToolTip(QA_DeleLB, "Delete Questions")
                                     QA_ToggLB.Text = "Toggle"
                                     ViewToolTip.SetToolTip(QA_ToggLB, "Toggle Enabled / Disabled States")
                                     ' Open edits are reverted and the editor is disabled, so no

@@ -341,7 +341,7 @@ Partial Public Class main
             _qaFollowingInt = value
         End Set
     End Property
-    Private _qaFollowingInt As Integer
+    Private _qaFollowingInt As Integer = -1
     Private PreviousSelectedIndices() As Integer
 
     Private Function QaEdit(Optional ByVal revert As Boolean = False) As Boolean
