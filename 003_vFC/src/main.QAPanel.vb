@@ -242,7 +242,10 @@ Partial Public Class main
             Catch ex As Exception
                 Console.WriteLine(ex.ToString)
             End Try
-            ' Last, as in Load_STPanel: the list loads the profile's questions into the editor.
+            ' Last, as in Load_STPanel: the list loads the profile's questions into the editor. Its
+            ' selection, the edited question or the search's matches, shows while the editor or
+            ' the search box has the focus.
+            QA_ViewList.HideSelection = False
             Load_QA_ViewList()
         End If
     End Sub
