@@ -171,6 +171,7 @@ Partial Public Class main
 
             Xquery.SetAttributeValue("case", Convert.ToInt32(q.CaseSensitive))
             Xquery.SetAttributeValue("type", q.Type) 'the questionType is set, return types can be altered later in here to support potential return type support
+            Xquery.SetAttributeValue("enab", Convert.ToInt32(q.Enabled))
 
             ' The editor's follow choice replaces q.Follows once one is made or cleared; with none
             ' (-1, not cleared) the question keeps the one it has.

@@ -395,8 +395,9 @@ Partial Public Class main
     End Function
 
     ''' <summary>
-    ''' Without Save, only VPQA_EnableTog is repainted and the question is untouched. With Save, the
-    ''' list label, the item colour and the "enab" attribute are written too.
+    ''' Without Save, only VPQA_EnableTog is repainted and the state goes into the question's
+    ''' details, for its save. With Save, the list label, the item colour and the "enab" attribute
+    ''' are written too.
     ''' </summary>
     Protected Friend Sub ToggleEnabled(ByVal Index As Integer, Optional ByVal Save As Boolean = False)
         Try
@@ -407,6 +408,8 @@ Partial Public Class main
                 Dim CheckQuestion As XElement = TestSlot.Root.Element("Ques").Elements.ToList(Index)
                 Item_Enabled = CheckQuestion.Attribute("enab").Value.ToString
                 Console.Write(CheckQuestion.Attribute("enab").Value.ToString)
+                ' The state switched to, which the question's save writes.
+                CurrentQuestionDetails.Enabled = Not Item_Enabled
 
                 ' Each branch paints the state being switched to. A question read as off gets the
                 ' "Disable" wording and, with Save, is stored as enab 1.

@@ -154,6 +154,12 @@ Public Class QATests
         Raise(Form.QA_ViewList, "OnDoubleClick", EventArgs.Empty)
         Click(Part("QA_Save"))
         Assert.Equal("1", Saved(3).Attribute("enab").Value)
+        ' The editor's toggle takes effect with the question's save.
+        Click(Part("VPQA_EnableTog"))
+        Assert.Equal("Enable Question", Text("VPQA_EnableTog"))
+        Assert.Equal("1", Saved(3).Attribute("enab").Value)
+        Click(Part("QA_Save"))
+        Assert.Equal("0", Saved(3).Attribute("enab").Value)
     End Sub
 
     <Fact>
