@@ -98,6 +98,8 @@ Public Class Search : Inherits ContainerControl
             AddHandler .MouseDown, AddressOf magn_MouseDown
             AddHandler .MouseUp, AddressOf magn_MouseUp
             searchTooltip.SetToolTip(magn, "Right-click for search options.")
+            ' In front of the box, whose region Mono doesn't clip it to.
+            .BringToFront()
         End With
 
         Me.BackColor = srch.BackColor

@@ -41,7 +41,7 @@ Partial Public Class main
                 With MI_QAAll : .Text = "All Columns" : .Tag = "1" : End With
                 With MI_QAQues : .Text = "Question" : .Tag = "2" : End With
                 With MI_QAAnsw : .Text = "Answer" : .Tag = "3" : End With
-                With MI_QACase : .Name = "QA_Search_Case" : .Text = "Case Sensitve" : .Checked = QA_CaseBL : End With
+                With MI_QACase : .Name = "QA_Search_Case" : .Text = "Case Sensitive" : .Checked = QA_CaseBL : End With
                 With MI_QAExact : .Name = "QA_Search_Exac" : .Text = "Exact Spelling" : .Checked = QA_ExacBL : End With
                 For Each Item As MenuItem In {MI_QAAll, MI_QAQues, MI_QAAnsw, MI_QACase, MI_QAExact}
                     Item.DefaultItem = (Item.Tag IsNot Nothing AndAlso CStr(Item.Tag) = QA_SearST)
