@@ -12,6 +12,9 @@ Partial Public Class main
     ''' The True/False menu of a True/False question's answer (QA_TrueMI, QA_FalsMI).
     ''' </summary>
     Private QA_QTypCM As ContextMenu
+    ''' <summary>
+    ''' The editor's part that holds the question's options; a click on its free space ends an edit.
+    ''' </summary>
     Private VPQA_Opp As Panel
 
     ''' <summary>
