@@ -165,7 +165,7 @@ Partial Public Class main
                     ' right edge on resize.
                     If Not ViewPanel.Snapped Then _
                     .Location = New Point(ClientSize.Width - 345, 5) _
-                    Else : .Location = New Point(ClientSize.Width - 248, 5)
+                    Else .Location = New Point(ClientSize.Width - 248, 5)
                     ' The search options menu opens from the magnifier, not from the text box.
                     .Height = 19 : .Width = 188 : .magn.ContextMenu = ST_SearCM
                     AddHandler .srch.KeyUp, AddressOf Control_KeyUp : AddHandler .magn.MouseClick, AddressOf Control_MouseClick

@@ -129,6 +129,8 @@ Public Class StatsTests
     Public Sub Search()
         Dim Form As vFC.main = AfterTwoQuizzes()
         Click(Form.VP_Sta)
+        ' Beside the unsnapped view column, in full sight.
+        Assert.Equal(Form.ClientSize.Width - 345, Form.ST_SearSB.Left)
         Form.ST_SearSB.srch.Text = "spain"
         Click(Form.ST_SearSB.magn)
         Assert.Equal("Capital of Spain?", Form.ST_ViewList.SelectedItems(0).Text)
