@@ -153,14 +153,16 @@ Partial Public Class ConfigurationMain
 	End Sub
 
 	''' <summary>
-	''' Builds the page for Program: the controls common to every program (Config_CommonPage) and
-	''' their descriptions.
+	''' Builds the page for Program: the controls common to every program (Config_CommonPage), their
+	''' descriptions, and the program's own (Load_Page).
 	''' </summary>
 	Protected Friend Sub Load_Config(ByVal Program As String)
 		CustOptionsCmB_Des = "Select a part of " & Program & " to customise. Hold Shift to reset a part instead."
 		PackageBTN_Des = "Saves " & Program & "'s current appearance as a theme file."
 		LocateBTN_Des = "Applies a theme file to " & Program & "."
+		BackColor = Config_Clr
 		Config_CommonPage(Me, Text_Clr, LButtons_Clr, Description_Clr)
+		Load_Page(Program)
 	End Sub
 
 	Protected Friend Sub LoadColors()

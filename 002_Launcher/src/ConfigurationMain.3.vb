@@ -223,9 +223,11 @@ Partial Public Class ConfigurationMain
 #Region "Reset Customization"
     Protected Friend Sub ResetBTN_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs)
         If main.PresetMode_Text(Program, 5, Nothing) = Windows.Forms.DialogResult.OK Then
-            ' DeleteSubKey throws when the key is missing or still has subkeys. Application.Exit
-            ' shares this Try, so the program only exits after a successful delete.
-            Try : CurrentUser.DeleteSubKey("Software\Pelronor\" & Program) : Application.Exit() : Catch ex As Exception : End Try
+            ' The program's key goes with its subkeys. DeleteSubKeyTree throws when the key is
+            ' missing. Application.Exit shares this Try, so the program only exits after a
+            ' successful delete; BypassClose lets the Launcher's window close instead of going to
+            ' the tray.
+            Try : CurrentUser.DeleteSubKeyTree("Software\Pelronor\" & Program) : main.BypassClose = True : Application.Exit() : Catch ex As Exception : End Try
         End If
     End Sub
 #End Region

@@ -252,7 +252,6 @@ Err_Handler:
                         .TabIndex = 2
                         .Text = "Cancel"
                         PackageThemeForm.Controls.Add(ActionBTN2)
-                        AddHandler .Click, AddressOf CancelBTN
                     End With
                 End If
 
@@ -408,9 +407,9 @@ Err_Handler:
         Else
             'Confirm Window Closing
             If Not (Package_Author = Nothing) Then
-                If Not (Package_Author = "Enter author name here." And Package_Theme = Nothing) Then
-                    If Not (Package_Theme = "Enter theme name here." And Package_Comment = Nothing) Then
-                        If Not (Package_Comment = "Enter author comment here") Then
+                If Not (Package_Author = "Insert author name here." And Package_Theme = Nothing) Then
+                    If Not (Package_Theme = "Insert theme name here." And Package_Comment = Nothing) Then
+                        If Not (Package_Comment = "Insert author comments here.") Then
                             ' OK discards the entered values. Any other answer sets e.Cancel and
                             ' keeps the window open with its text.
                             If (main.PresetMode_Text("Are you sure you want to cancel?", 0, Nothing) = System.Windows.Forms.DialogResult.OK) Then

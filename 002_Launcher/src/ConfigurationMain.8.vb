@@ -40,11 +40,12 @@ Partial Public Class ConfigurationMain
 
             If sender.Name = "UC20_DefaultNUD" Then
                 Dim UC20_DefaultNUD As NumericUpDown = sender
-                ' The Tag doubles as the registry value name. "IN" is stored as a string value and
-                ' every other tag as a DWORD, so readers must read them back differently.
+                ' The Tag doubles as the registry value name. "IN" is stored as a string value (its
+                ' text: Mono turns no number into a string value) and every other tag as a DWORD,
+                ' so readers must read them back differently.
                 If UC20_DefaultNUD.Tag = "IN"
                     SetValue(Prog_RegSTR,
-                             UC20_DefaultNUD.Tag, UC20_DefaultNUD.Value,
+                             UC20_DefaultNUD.Tag, CStr(UC20_DefaultNUD.Value),
                              RegistryValueKind.String)
                 Else
                     SetValue(Prog_RegSTR,
@@ -182,9 +183,12 @@ Partial Public Class ConfigurationMain
                                           DirectCast(Controls("MA_DefaultsDUD"), DomainUpDown)
 
                     ' The shared DomainUpDown is emptied before it is refilled, so each combo box
-                    ' choice shows only its own list.
+                    ' choice shows only its own list. Emptying it stores nothing (Mono reports the
+                    ' cleared selection as a change).
+                    RemoveHandler MA_DefaultsDUD.SelectedItemChanged, AddressOf Control_ValueChanged
                     MA_DefaultsDUD.SelectedItem = Nothing
                     MA_DefaultsDUD.Items.Clear()
+                    AddHandler MA_DefaultsDUD.SelectedItemChanged, AddressOf Control_ValueChanged
 
                     MA_DefaultsDUD = Nothing
 

@@ -69,7 +69,7 @@ Partial Public Class ConfigurationMain
 
     'WEBSEARCH config
     Private WS_PreviewCB_Des, WS_FavSwitchCB_Des, WS_RetroCB_Des, WS_NotifyCB_Des, DurationBTN_Des As Object
-    Private Config_Duration_Des, WS_Duration_ModeLB_Des, WS_DurationNUD_Des As Object
+    Private Config_DurationBTN_Des, WS_Duration_ModeLB_Des, WS_DurationNUD_Des As Object
 
     'WEbsearch 12 variables
     Friend WS1300ExpandFavoritesCheckBoxDes, WS1300ShowOnClickCheckBoxDes, WS1300PromptsCheckBoxDes,

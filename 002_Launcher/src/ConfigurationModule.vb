@@ -215,9 +215,9 @@ Partial Public Class ConfigurationMain
         End If
 
         '20111201: Modified to work for all configurations, instead of "main"
-        If Me.Text <> Program Then
-            ' When this dialog is not titled with the configured program, a pending restart is
-            ' only flagged and no prompt is shown.
+        If Application.ProductName <> Program Then
+            ' When the configured program is not the one running this dialog, a pending restart
+            ' is only flagged and no prompt is shown.
             Registry.SetValue(main.RegSTR & Program, "/R", 1)
             Exit Sub
         End If
@@ -231,7 +231,9 @@ Partial Public Class ConfigurationMain
                 Registry.SetValue(main.RegSTR & Program, "/R", 0)
 
                 ' The message loop is ended first, then Application.Restart starts a new instance
-                ' of the application.
+                ' of the application; BypassClose lets the Launcher's window close instead of
+                ' going to the tray.
+                main.BypassClose = True
                 Application.ExitThread()
                 Application.Restart()
             Else

@@ -424,10 +424,18 @@ Bill:
                 Console.WriteLine(ex.ToString)
             End Try
         End Sub
+        ''' <summary>
+        ''' Where the private font can't be loaded (gdi32 isn't there under Mono), ApplyFont's font is
+        ''' taken.
+        ''' </summary>
         Public ReadOnly Property ApplyFont1200(ByVal Size As Single, ByVal Style As FontStyle) As Font
             Get
-                LoadFont1200()
-                Return New Font(PelronorFonts.Families(0), Size, Style, GraphicsUnit.Point)
+                Try
+                    LoadFont1200()
+                    Return New Font(PelronorFonts.Families(0), Size, Style, GraphicsUnit.Point)
+                Catch ex As Exception
+                    Return ApplyFont(Size, Style)
+                End Try
             End Get
         End Property
         Public Function MS_Sans_Serif(ByVal Size As Single, ByVal Style As FontStyle) As Font

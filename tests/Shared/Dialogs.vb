@@ -26,7 +26,7 @@ Public Module Dialogs
         Return Seen
     End Function
 
-    Private Function DialogText(ByVal Dialog As Form) As String
+    Public Function DialogText(ByVal Dialog As Form) As String
         Dim Field = Dialog.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Return If(Field Is Nothing, Dialog.Text, CStr(Field.GetValue(Dialog)))
     End Function

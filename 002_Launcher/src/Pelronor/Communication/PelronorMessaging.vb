@@ -37,6 +37,19 @@ Public Module PelronorMessaging
         ByVal lpWindowName As String _
     ) As IntPtr
 
+
+    ''' <summary>
+    ''' FindWindow; no window where user32 isn't there (Mono).
+    ''' </summary>
+    Private Function FindReceiver(ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+        Try
+            Return FindWindow(lpClassName, lpWindowName)
+        Catch ex As Exception
+            Console.WriteLine(ex.ToString)
+            Return IntPtr.Zero
+        End Try
+    End Function
+
 #End Region
 #Region "For Wallpaper Switcher"
     Public Enum AppList
@@ -67,7 +80,7 @@ Public Module PelronorMessaging
                         Dim Window As String = Nothing
                         ' A Nothing class name makes FindWindow match any top-level window with
                         ' this title.
-                        ReceiverWindow = PelronorMessaging.FindWindow(Window, appTitle)
+                        ReceiverWindow = FindReceiver(Window, appTitle)
                         Return True
                     End If
                 End If
@@ -96,7 +109,7 @@ Public Module PelronorMessaging
                             End If
                         End If
                         Dim Window As String = Nothing
-                        ReceiverWindow = PelronorMessaging.FindWindow(Window, appTitle)
+                        ReceiverWindow = FindReceiver(Window, appTitle)
                         Return True
                     End If
                 End If
