@@ -324,6 +324,7 @@ HideLauncher:
 
     Sub main_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If GetDemand = True And Network_Availability = True Then
+            Initial_DemandTHRD()
         End If
     End Sub
     Sub main_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed

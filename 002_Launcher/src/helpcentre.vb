@@ -8,24 +8,41 @@ Public Class helpcentre
     Private Const EHF_EncryptSALT_1000 As String = "<ENCRYPTION_SALT>"
     '#Encryption keys
 
-    Private ReadOnly HC_Text_Size As Size
+    Private ReadOnly HC_Text_Size As New Size(282, 296)
     Private HC_ClientSize As Size
-    Private WithEvents HC_ScrollTimer As System.Windows.Forms.Timer
+    Private WithEvents HC_ScrollTimer As New System.Windows.Forms.Timer With {.Interval = 150}
     Private HC_ScrollType As Byte
-    Private HC_Panel As Panel
-    Private HC_Text As Label
+    ''' <summary>
+    ''' The text sections' page, between the tab strip and the scroll buttons. HC_Text wraps at its
+    ''' width and grows downward, and the scroll buttons move it inside the page.
+    ''' </summary>
+    Private HC_Panel As New Panel With {.BackColor = Color.Transparent, .Location = New Point(10, 40), .Size = HC_Text_Size, .Visible = False}
+    Private HC_Text As New Label With {.AutoSize = True, .BackColor = Color.Transparent, .MaximumSize = New Size(HC_Text_Size.Width, 0)}
     ''' <summary>
     ''' Maps name_version_section keys to section text, and to tutorial figures as Bitmaps. Load_EHF
     ''' fills it and FormClosed clears it.
     ''' </summary>
-    Protected Friend Documentation As Generic.SortedDictionary(Of String, Object)
+    Protected Friend Documentation As New Generic.SortedDictionary(Of String, Object)
     Protected Friend Application_Name As String
     Protected Friend Application_Version As String
     Protected Friend Tutorial_Step As Integer
-    Private TestSTR As System.Text.StringBuilder
-    Private ScrollSTR As System.Text.StringBuilder
+    Private TestSTR As New System.Text.StringBuilder
+    Private ScrollSTR As New System.Text.StringBuilder
 
-    Private Sub helpcentre_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub New()
+        InitializeComponent()
+        ' The code lays the window out in the designer's pixels (the tutorial's 647 x 441, the scroll
+        ' buttons' places). Where the font measures otherwise than in the designer (6 x 14, under
+        ' Mono 6 x 12), the form has scaled itself, and its tab labels became too low for their
+        ' text: it is scaled back.
+        Scale(New SizeF(6 / CurrentAutoScaleDimensions.Width, 14 / CurrentAutoScaleDimensions.Height))
+        ' Revoke_Tutorial shrinks the window back to the size it opens with.
+        HC_ClientSize = ClientSize
+        HC_Panel.Controls.Add(HC_Text)
+        Controls.Add(HC_Panel)
+    End Sub
+
+    Private Sub helpcentre_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         main.Critical_ComponentSearch()
 
         Try
@@ -40,7 +57,7 @@ Public Class helpcentre
         End Try
     End Sub
 
-    Private Sub helpcentre_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub helpcentre_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try
             Application_Name = Nothing
             Application_Version = Nothing
@@ -265,12 +282,14 @@ L0:
         ' Clearing the form wipes the divider that Engage_Tutorial drew with CreateGraphics, since
         ' that line is not repainted by the form.
         Me.CreateGraphics.Clear(BackColor)
-        Do Until (Me.ClientSize.Width = HC_ClientSize.Width)
+        ' The steps of 4 px needn't meet the size exactly: the last one is made up.
+        Do Until (Me.ClientSize.Width <= HC_ClientSize.Width)
             Me.Width -= 4
         Loop
-        Do Until (Me.ClientSize.Height = HC_ClientSize.Height)
+        Do Until (Me.ClientSize.Height <= HC_ClientSize.Height)
             Me.Height -= 4
         Loop
+        Me.ClientSize = HC_ClientSize
 
         Do Until (Left_Navigation.Location.Y = 0) And (HC_Navigation_Panel.Location.Y = 0) And (Right_Navigation.Location.Y = 0)
             Left_Navigation.Location = New Point(Left_Navigation.Location.X, Left_Navigation.Location.Y + 1)
@@ -386,12 +405,12 @@ L1:
 
         Threading.Thread.Sleep(150)
         Split()
-        ' The client area grows in 4 px steps until it is exactly 647 × 441, the size the tutorial
-        ' controls are laid out for.
-        Do Until (Me.ClientSize.Width = 647)
+        ' The client area grows in 4 px steps until it reaches 647 × 441, the size the tutorial
+        ' controls are laid out for; L8 sets that size exactly.
+        Do Until (Me.ClientSize.Width >= 647)
             Me.Width += 4
         Loop
-        Do Until (Me.ClientSize.Height = 441)
+        Do Until (Me.ClientSize.Height >= 441)
             Me.Height += 4
         Loop
         Split(True)
@@ -783,7 +802,7 @@ L0:
 L0:
     End Sub
 
-    Private Sub helpcentre_Move(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub helpcentre_Move(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Move
         Try
             ' The divider is drawn with CreateGraphics and is not kept, so it is redrawn here when
             ' in tutorial layout.

@@ -109,6 +109,10 @@ Partial Public Class main
     ''' <summary>Handles general Launcher Startup procedures and Sub-routines</summary>
     Public Sub New()
         InitializeComponent()
+        ' The code places its controls in the designer's pixels (the tabs, the catalogue's buttons).
+        ' Where the font measures otherwise than in the designer (6 x 14, under Mono 6 x 12), the
+        ' form has scaled itself, and cut off the bottom of the info panel: it is scaled back.
+        Scale(New SizeF(6 / CurrentAutoScaleDimensions.Width, 14 / CurrentAutoScaleDimensions.Height))
         'Registry Updates
         Registry.SetValue("HKEY_CURRENT_USER\Software\Pelronor\Launcher\Current Versions", "Launcher", Me.ProductVersion)
         Registry.SetValue("HKEY_CURRENT_USER\Software\Pelronor\Launcher", "Launcher", CoreSTR + "Launcher.exe")

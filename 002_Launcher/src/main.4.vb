@@ -233,8 +233,12 @@ Partial Public Class main
         helpcentre.Icon = Application.OpenForms(0).Icon
         helpcentre.ShowInTaskbar = False
 
-        Do Until main.MiddleLB.Text = Program And main.VerNo.Text = Application.ProductVersion
+        ' The ring stops at the calling program's name and version. A caller whose version isn't the
+        ' one registered for its name is found by its name alone after a full turn (7 steps).
+        Dim Turn As Integer = 0
+        Do Until main.MiddleLB.Text = Program And (main.VerNo.Text = Application.ProductVersion Or Turn >= 7)
             main.Cycle_Down()
+            Turn += 1
         Loop
 
 

@@ -362,7 +362,7 @@ Bill:
                 ' This is a static setting, so it turns off the cross-thread check for every
                 ' control in the process, not just for this download.
                 Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
-                Download_Files("http://updates.example/launcher/demand.xml", "demand.xml", "Updating Pelronor on Demand", Nothing, Pelronor_AppData & "\Launcher\")
+                Download_Files("http://updates.example/launcher/demand.xml", "Demand.xml", "Updating Pelronor on Demand", Nothing, Pelronor_AppData & "\Launcher\")
             Catch ex As Exception
             End Try
         End Sub

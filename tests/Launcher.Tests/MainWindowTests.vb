@@ -215,7 +215,7 @@ Public Class MainWindowTests
     ''' <summary>
     ''' The start, for a user who has seen the Launcher's tutorial: help opens on its first page.
     ''' </summary>
-    Private Shared Function TutorialSeen() As Launcher.main
+    Friend Shared Function TutorialSeen() As Launcher.main
         Dim Form As Launcher.main = Startup()
         Registry.SetValue("HKEY_CURRENT_USER\Software\Pelronor\Launcher", "First Run", 1)
         Form.Select_Info()

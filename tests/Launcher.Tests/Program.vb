@@ -43,10 +43,11 @@ Public Module Program
 
     ''' <summary>
     ''' The program's startup (My.MyApplication) with no settings or catalogue saved; returns its
-    ''' main window.
+    ''' main window. It fetches the catalogue (the Demand setting) only when asked to.
     ''' </summary>
-    Public Function Startup() As Launcher.main
+    Public Function Startup(Optional ByVal Demand As Integer = 0) As Launcher.main
         Registry.CurrentUser.DeleteSubKeyTree("Software\Pelronor", False)
+        Registry.SetValue("HKEY_CURRENT_USER\Software\Pelronor\Launcher\Config", "Demand", Demand)
         Dim Saved As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Pelronor")
         If Directory.Exists(Saved) Then Directory.Delete(Saved, True)
         Dim App As New Global.My.MyApplication

@@ -3,15 +3,17 @@
 ''' </summary>
 Public Module Dialogs
     ''' <summary>
-    ''' Runs Action; each modal dialog it opens is closed with Result. Returns the dialogs' texts.
+    ''' Runs Action; each modal dialog it opens is closed with Result (after Look, if given, has read
+    ''' it). Returns the dialogs' texts.
     ''' </summary>
-    Public Function Answering(ByVal Result As DialogResult, ByVal Action As Action) As List(Of String)
+    Public Function Answering(ByVal Result As DialogResult, ByVal Action As Action, Optional ByVal Look As Action(Of Form) = Nothing) As List(Of String)
         Dim Seen As New List(Of String)
         Dim Ticker As New Timer With {.Interval = 50}
         AddHandler Ticker.Tick, Sub()
                                     For Each Open As Form In Application.OpenForms
                                         If Open.Modal Then
                                             Seen.Add(DialogText(Open))
+                                            If Look IsNot Nothing Then Look(Open)
                                             Open.DialogResult = Result
                                             Exit For
                                         End If
