@@ -30,16 +30,25 @@ Public Class DemandTests
         Finally
             Environment.SetEnvironmentVariable("http_proxy", Nothing)
             If Server IsNot Nothing Then Server.Kill()
+            ' The other tests' starts don't fetch the catalogue.
+            Registry.SetValue("HKEY_CURRENT_USER\Software\Pelronor\Launcher\Config", "Demand", 0)
         End Try
     End Sub
 
     ''' <summary>
-    ''' Waits until a process runs File (started since Since), and returns those processes.
+    ''' The processes that run Program (its full path).
     ''' </summary>
-    Friend Shared Function Started(ByVal File As String, ByVal Since As Date) As Process()
+    Friend Shared Function Running(ByVal Program As String) As Process()
+        Return Process.GetProcesses.Where(Function(Other) File.Exists("/proc/" & Other.Id & "/cmdline") AndAlso File.ReadAllText("/proc/" & Other.Id & "/cmdline").Split(ChrW(0)).Any(Function(Arg) Arg.Replace("\"c, "/"c) = Program)).ToArray
+    End Function
+
+    ''' <summary>
+    ''' Waits (20 s at most) until processes run Program that didn't before, and returns them.
+    ''' </summary>
+    Friend Shared Function Started(ByVal Program As String, ByVal Before As Process()) As Process()
         Dim Until As Date = Date.Now.AddSeconds(20)
         Do
-            Dim Found As Process() = Process.GetProcesses.Where(Function(Other) IO.File.Exists("/proc/" & Other.Id & "/cmdline") AndAlso IO.File.ReadAllText("/proc/" & Other.Id & "/cmdline").Split(ChrW(0)).Any(Function(Arg) Path.GetFileName(Arg) = File) AndAlso Other.StartTime >= Since).ToArray
+            Dim Found As Process() = Running(Program).Where(Function(Other) Not Before.Any(Function(Old) Old.Id = Other.Id)).ToArray
             If Found.Length > 0 OrElse Date.Now > Until Then Return Found
             Threading.Thread.Sleep(200)
         Loop
@@ -49,14 +58,14 @@ Public Class DemandTests
     ''' The start, which fetches the catalogue; returns the texts of the dialogs that it shows.
     ''' </summary>
     Private Shared Function Fetching(ByRef Form As Launcher.main) As List(Of String)
-        Dim Started As Launcher.main = Nothing
+        Dim Opened As Launcher.main = Nothing
         Fetching = Dialogs.Answering(DialogResult.OK, Sub()
-                                                           Started = Startup(1)
-                                                           Do While Started.DemandTHRD.IsAlive
+                                                           Opened = Startup(1)
+                                                           Do While Opened.DemandTHRD.IsAlive
                                                                Application.DoEvents()
                                                            Loop
                                                        End Sub)
-        Form = Started
+        Form = Opened
     End Function
 
     Private Shared Function Row(ByVal Catalogue As String, ByVal Column As String) As String
@@ -108,12 +117,13 @@ Public Class DemandTests
         Dim Form As Launcher.main = Nothing
         Fetching(Form)
         Raise(Form.Demand_InfoTab, "OnMouseUp", Left)
-        Dim Since As Date = Date.Now
+        Dim Product As String = Path.Combine(Desktop, "launcher1.2.exe")
+        Dim Before As Process() = Running(Product)
         Assert.Equal({"Are you sure you want to download this application?", "Would you like to run Launcher? Other " & vbNewLine & "Pelronor applications will be forced to closed."}, Dialogs.Answering(DialogResult.OK, Sub() Raise(Form.InfoPanel.Controls("DownloadProduct"), "OnClick", Left)))
-        Assert.Equal(File.ReadAllBytes(Path.Combine(Site, "updates.example/launcher/launcher1.2.exe")), File.ReadAllBytes(Path.Combine(Desktop, "launcher1.2.exe")))
-        Dim Running As Process() = Started("launcher1.2.exe", Since)
-        Assert.Single(Running)
-        Running(0).Kill()
+        Assert.Equal(File.ReadAllBytes(Path.Combine(Site, "updates.example/launcher/launcher1.2.exe")), File.ReadAllBytes(Product))
+        Dim Run As Process() = Started(Product, Before)
+        Assert.Single(Run)
+        Run(0).Kill()
         ' The Launcher closes for the one it started.
         Assert.True(Form.IsDisposed)
     End Sub

@@ -70,7 +70,7 @@ Public Class HelpCentreTests
         File.Copy(GetType(Program).Assembly.Location, ClockED, True)
         Using Running As Process = Process.Start(New ProcessStartInfo("mono", """" & ClockED & """") With {.UseShellExecute = False})
             Try
-                DemandTests.Started("ClockED.exe", Date.MinValue)
+                DemandTests.Started(ClockED, {})
                 Raise(Form.LaunchPadIcon, "OnMouseDown", Right)
                 Assert.Equal({"The help file cannot be found. Do you wish to download it?"}, Dialogs.Answering(DialogResult.Cancel, Sub() Form.ClockED_HelpCentreMI.PerformClick()))
                 Assert.Equal("ClockED", Form.MiddleLB.Text)
@@ -178,11 +178,11 @@ Public Class HelpCentreTests
 
     Public Sub Download()
         Dim Form As Launcher.main = MainWindowTests.TutorialSeen()
-        Dim Started As Date = Date.Now
+        Dim Before As Process() = DemandTests.Running(Install.Folder & "Launcher.exe")
         ' EFH fetches the file while the Launcher closes, then starts the Launcher again.
         Assert.Equal({"The help file cannot be found. Do you wish to download it?"}, Dialogs.Answering(DialogResult.OK, Sub() Form.Help_Centre_About.PerformClick()))
         Assert.True(Form.IsDisposed)
-        Dim Again As Process() = DemandTests.Started("Launcher.exe", Started)
+        Dim Again As Process() = DemandTests.Started(Install.Folder & "Launcher.exe", Before)
         Assert.Single(Again)
         Again(0).Kill()
     End Sub

@@ -39,7 +39,10 @@ Public Class MainWindowTests
                 If Not First.HasExited Then Exit For
             Next
             Using Second As Process = StartLauncher()
-                Assert.True(Second.WaitForExit(20000))
+                Dim HandedOver As Boolean = Second.WaitForExit(20000)
+                ' One that didn't hand over would keep the next starts from handing over to theirs.
+                If Not HandedOver Then Second.Kill()
+                Assert.True(HandedOver)
             End Using
             Assert.False(First.HasExited)
         Finally
