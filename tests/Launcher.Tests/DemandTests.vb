@@ -30,8 +30,6 @@ Public Class DemandTests
         Finally
             Environment.SetEnvironmentVariable("http_proxy", Nothing)
             If Server IsNot Nothing Then Server.Kill()
-            ' The other tests' starts don't fetch the catalogue.
-            Registry.SetValue("HKEY_CURRENT_USER\Software\Pelronor\Launcher\Config", "Demand", 0)
         End Try
     End Sub
 
@@ -60,7 +58,7 @@ Public Class DemandTests
     Private Shared Function Fetching(ByRef Form As Launcher.main) As List(Of String)
         Dim Opened As Launcher.main = Nothing
         Fetching = Dialogs.Answering(DialogResult.OK, Sub()
-                                                           Opened = Startup(1)
+                                                           Opened = Startup(True)
                                                            Do While Opened.DemandTHRD.IsAlive
                                                                Application.DoEvents()
                                                            Loop

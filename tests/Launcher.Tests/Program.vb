@@ -43,15 +43,16 @@ Public Module Program
 
     ''' <summary>
     ''' The program's startup (My.MyApplication) with no settings or catalogue saved; returns its
-    ''' main window. It fetches the catalogue (the Demand setting) only when asked to.
+    ''' main window. It fetches the catalogue (the Demand setting, on while unset) only when asked to.
     ''' </summary>
-    Public Function Startup(Optional ByVal Demand As Integer = 0) As Launcher.main
+    Public Function Startup(Optional ByVal Fetch As Boolean = False) As Launcher.main
         Registry.CurrentUser.DeleteSubKeyTree("Software\Pelronor", False)
-        Registry.SetValue("HKEY_CURRENT_USER\Software\Pelronor\Launcher\Config", "Demand", Demand)
+        If Not Fetch Then Registry.SetValue("HKEY_CURRENT_USER\Software\Pelronor\Launcher\Config", "Demand", 0)
         Dim Saved As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Pelronor")
         If Directory.Exists(Saved) Then Directory.Delete(Saved, True)
         Dim App As New Global.My.MyApplication
         App.LA_Startup()
+        Registry.CurrentUser.OpenSubKey("Software\Pelronor\Launcher\Config", True).DeleteValue("Demand", False)
         Return Global.My.MyProject.Forms.main
     End Function
 
