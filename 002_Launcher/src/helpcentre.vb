@@ -66,6 +66,8 @@ Public Class helpcentre
             ' Fields are reset before Dispose so a later load starts with no step or
             ' documentation.
             Dispose()
+            ' Nothing is brought back once the Launcher has closed (for the help file's download).
+            If Application.OpenForms.Count = 0 Then Exit Sub
 
             ' The main launcher is shown again only when its Minimize setting is 0 or 2 (missing
             ' counts as 0), this product is "Launcher", and main's menu still offers "Show".
@@ -893,7 +895,9 @@ L0:
         ' Log, Troubleshooting and Acknowledgments. 0 selects no tab.
         Dim NO_USE As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
         'Load the right tab information.
-        If Section = 1 Then
+        If Me.IsDisposed Then
+            ' Load_EHF closed the form (no help file): there is no tab to load.
+        ElseIf Section = 1 Then
             AboutLB_MouseUp(AboutLB, NO_USE)
         ElseIf Section = 2 Then
             TutorialLB_MouseUp(TutorialLB, NO_USE)
