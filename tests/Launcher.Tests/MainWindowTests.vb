@@ -39,7 +39,10 @@ Public Class MainWindowTests
                 If Not First.HasExited Then Exit For
             Next
             Using Second As Process = StartLauncher()
-                Assert.True(Second.WaitForExit(20000))
+                Dim HandedOver As Boolean = Second.WaitForExit(20000)
+                ' One that didn't hand over would keep the next starts from handing over to theirs.
+                If Not HandedOver Then Second.Kill()
+                Assert.True(HandedOver)
             End Using
             Assert.False(First.HasExited)
         Finally
@@ -215,7 +218,7 @@ Public Class MainWindowTests
     ''' <summary>
     ''' The start, for a user who has seen the Launcher's tutorial: help opens on its first page.
     ''' </summary>
-    Private Shared Function TutorialSeen() As Launcher.main
+    Friend Shared Function TutorialSeen() As Launcher.main
         Dim Form As Launcher.main = Startup()
         Registry.SetValue("HKEY_CURRENT_USER\Software\Pelronor\Launcher", "First Run", 1)
         Form.Select_Info()
