@@ -164,6 +164,7 @@ Public Class ConfigurationTests
 
     Public Sub CommonOptions()
         Dim Form As Launcher.main = Startup()
+        Registry.CurrentUser.OpenSubKey("Software\Pelronor\Launcher\Config", True).DeleteValue("Demand", False)
         Dim Shortcut As String = Path.Combine(Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)).FullName, "Launcher.lnk")
         Dim Names = {"TrayCB", "StartCB", "ShortcutCB", "DemandCB", "InvertCycleCB"}
         Configure(Form, "Launcher", Sub(Dialog)

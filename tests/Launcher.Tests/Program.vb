@@ -43,7 +43,8 @@ Public Module Program
 
     ''' <summary>
     ''' The program's startup (My.MyApplication) with no settings or catalogue saved; returns its
-    ''' main window. It fetches the catalogue (the Demand setting, on while unset) only when asked to.
+    ''' main window. It fetches the catalogue (the Demand setting, on while unset) only when asked to:
+    ''' otherwise the setting stays off.
     ''' </summary>
     Public Function Startup(Optional ByVal Fetch As Boolean = False) As Launcher.main
         Registry.CurrentUser.DeleteSubKeyTree("Software\Pelronor", False)
@@ -52,7 +53,6 @@ Public Module Program
         If Directory.Exists(Saved) Then Directory.Delete(Saved, True)
         Dim App As New Global.My.MyApplication
         App.LA_Startup()
-        Registry.CurrentUser.OpenSubKey("Software\Pelronor\Launcher\Config", True).DeleteValue("Demand", False)
         Return Global.My.MyProject.Forms.main
     End Function
 
