@@ -47,6 +47,11 @@ Public Class ConfigurationTests
                                             Open.BeginInvoke(Sub()
                                                                  Try
                                                                      If TypeOf Answer Is String Then
+                                                                         ' Mono's file dialog hangs when it closes while drawing thumbnails: let it draw them.
+                                                                         Dim Drawn As Date = Now.AddMilliseconds(500)
+                                                                         Do While Now < Drawn
+                                                                             Application.DoEvents()
+                                                                         Loop
                                                                          Controls(Open).OfType(Of ComboBox).First(Function(Box) Box.DropDownStyle = ComboBoxStyle.DropDown).Text = Answer
                                                                          Controls(Open).OfType(Of Button).First(Function(Accept) Accept.Text = "Open" OrElse Accept.Text = "Save").PerformClick()
                                                                      ElseIf TypeOf Answer Is DialogResult Then

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Runs the Launcher in a process of its own, as Launcher.exe does: each test runs its job
-''' (Class.Method) in a child process of this exe. Without arguments the exe only waits: a copy of it
-''' stands for a program of the ring that the Launcher starts, restarts and ends.
+''' (Class.Method) in a child process of this exe (Jobs.InProgram). Without arguments the exe only
+''' waits: a copy of it stands for a program of the ring that the Launcher starts, restarts and ends.
 ''' </summary>
 Public Module Program
     <STAThread>
@@ -10,36 +10,8 @@ Public Module Program
             Threading.Thread.Sleep(120000)
             Return 0
         End If
-        Dim Job As String() = Args(0).Split("."c)
-        Dim Owner As Type = GetType(Program).Assembly.GetType("Launcher.Tests." & Job(0))
-        Try
-            Owner.GetMethod(Job(1)).Invoke(Activator.CreateInstance(Owner), Nothing)
-            Return 0
-        Catch ex As Reflection.TargetInvocationException
-            Console.WriteLine("FAILED: " & ex.InnerException.ToString)
-            Return 1
-        End Try
+        Return RunJob(Args)
     End Function
-
-    ''' <summary>
-    ''' Runs Job ("Class.Method" of this assembly) in a child process; fails with its output when
-    ''' the job fails. A child whose Mono couldn't open the X display (now and then on a busy machine,
-    ''' before the server sees the connection) is started again.
-    ''' </summary>
-    Public Sub InProgram(ByVal Job As String)
-        Install.Ensure()
-        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Launcher.Tests.exe") & """ " & Job) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        For Attempt As Integer = 1 To 3
-            Using Child As Process = Process.Start(Info)
-                Dim Output = Child.StandardOutput.ReadToEndAsync()
-                If Not Child.WaitForExit(120000) Then Child.Kill()
-                Child.WaitForExit()
-                If Child.ExitCode <> 0 AndAlso Output.Result.Contains("Could not open display") AndAlso Attempt < 3 Then Continue For
-                Assert.True(Child.ExitCode = 0, Output.Result.Substring(Math.Max(0, Output.Result.IndexOf("FAILED: "))))
-                Return
-            End Using
-        Next
-    End Sub
 
     ''' <summary>
     ''' The program's startup (My.MyApplication) with no settings or catalogue saved; returns its

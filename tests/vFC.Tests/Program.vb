@@ -4,38 +4,13 @@ Imports Microsoft.VisualBasic.ApplicationServices
 ''' <summary>
 ''' Runs vFC in a process of its own, as vFlashCard.exe does: the component check looks beside the
 ''' running program for its libraries, and this test exe has them beside it (the test host has
-''' not). Each test runs its job (Class.Method) in a child process of this exe.
+''' not). Each test runs its job (Class.Method) in a child process of this exe (Jobs.InProgram).
 ''' </summary>
 Public Module Program
     <STAThread>
     Public Function Main(ByVal Args As String()) As Integer
-        Dim Job As String() = Args(0).Split("."c)
-        Dim Owner As Type = GetType(Program).Assembly.GetType("vFC.Tests." & Job(0))
-        Try
-            Owner.GetMethod(Job(1)).Invoke(Activator.CreateInstance(Owner), Nothing)
-            Return 0
-        Catch ex As Reflection.TargetInvocationException
-            Console.WriteLine("FAILED: " & ex.InnerException.ToString)
-            Return 1
-        End Try
+        Return RunJob(Args)
     End Function
-
-    ''' <summary>
-    ''' Runs Job ("Class.Method" of this assembly) in a child process, with these command-line
-    ''' switches after it; fails with its output when the job fails.
-    ''' </summary>
-    Public Sub InProgram(ByVal Job As String, ParamArray Switches As String())
-        Install.Ensure()
-        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "vFC.Tests.exe") & """ " & Job & " " & String.Join(" ", Switches)) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        Using Child As Process = Process.Start(Info)
-            Dim Output = Child.StandardOutput.ReadToEndAsync()
-            Child.StandardError.ReadToEndAsync()
-            If Not Child.WaitForExit(120000) Then Child.Kill()
-            Child.WaitForExit()
-            Dim Failure As String = Output.Result.Substring(Math.Max(0, Output.Result.IndexOf("FAILED: ")))
-            Assert.True(Child.ExitCode = 0, Failure)
-        End Using
-    End Sub
 
     ''' <summary>
     ''' The program's startup with these command-line arguments (My.MyApplication); returns its
