@@ -248,7 +248,11 @@ Public Class ConfigurationTests
         Next
         Configure(Form, "Launcher", Sub(Dialog)
                                         Assert.Equal({Color.Gainsboro, Colours(1), Colours(7), Colours(9), Colours(8)}.Select(Function(Colour) Colour.ToArgb), {Dialog.Controls("PackageBTN").BackColor, Dialog.BackColor, Dialog.Controls("TrayCB").ForeColor, Dialog.Controls("DescriptionLB").ForeColor, CType(Dialog, Launcher.ConfigurationMain).HorLine_Pen.Color}.Select(Function(Colour) Colour.ToArgb))
-                                    End Sub)
+                                        ' Reset mode offers Reset All, which clears every colour and background once confirmed.
+                                        Raise(Dialog.Controls("CustOptionsCmB"), "OnKeyDown", New KeyEventArgs(Keys.ShiftKey))
+                                        CType(Dialog.Controls("CustOptionsCmB"), ComboBox).SelectedItem = "Reset All"
+                                    End Sub, DialogResult.OK)
+        Assert.Empty(Registry.CurrentUser.OpenSubKey("Software\Pelronor\Launcher\Config").GetValueNames.Intersect(Values.Concat({"!Icon", "Config_Background", "Main_Background"})))
     End Sub
 
     <Fact>

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The profile jobs: the profile manager, the Import/Export view and a profile on the command line,
-''' each run in a program of its own (Program.InProgram) on profiles that the test makes.
+''' each run in a program of its own (Jobs.InProgram) on profiles that the test makes.
 ''' </summary>
 Public Class ProfileTests
     <Fact>

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' The Q&A view's jobs, each in a child process (Program.InProgram), on a profile of five
+''' The Q&A view's jobs, each in a child process (Jobs.InProgram), on a profile of five
 ''' questions that the job writes and the program loads at start.
 ''' </summary>
 Public Class QATests
