@@ -485,9 +485,9 @@ L0:
         With Me.HC_Text
             .Font = main.MS_Sans_Serif(9, FontStyle.Regular)
             .Location = New Point(0, 0)
-            ' MinimumSize is cleared so the label is not held at HC_Text_Size and its height can
+            ' MinimumSize keeps only the page's width, so the label wraps at it and its height can
             ' follow the text.
-            .MinimumSize = Nothing
+            .MinimumSize = New Size(HC_Text_Size.Width, 0)
             .Height = .PreferredHeight
             .Tag = "AcknowledgmentsLB"
             .Text = Documentation.Item(Application_Name & "_" & Application_Version & "_Acknowledgments")

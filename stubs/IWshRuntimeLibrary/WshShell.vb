@@ -56,7 +56,7 @@ Public Class WshShortcut
             Writer.Write(New Byte(27) {}) ' three file times and the file size
             Writer.Write(IconIndex)
             Writer.Write(1) ' show normal
-            Writer.Write(New Byte(9) {}) ' hot key and reserved
+            Writer.Write(New Byte(11) {}) ' hot key and reserved
             For Each Text As String In {Description, TargetPath, TargetPath.Substring(0, Math.Max(0, TargetPath.LastIndexOfAny("\/".ToCharArray))), IconPath}
                 Writer.Write(CShort(Text.Length))
                 Writer.Write(Text.ToCharArray)

@@ -39,6 +39,9 @@ Public Class HelpCentreTests
         ' The tabs switch the sections.
         Dialogs.Answering(DialogResult.Cancel, Sub() Form.Help_Centre_Acknowledgments.PerformClick(),
                           Sub(Help)
+                              ' The Acknowledgments wrap at the page's width, and the label is as high as the wrapped text.
+                              Dim Text As Label = Field(Help, "HC_Text")
+                              Assert.True(Text.Width = 282 AndAlso Text.Height >= TextRenderer.MeasureText(Text.Text, Text.Font, New Size(282, 0), TextFormatFlags.WordBreak).Height, Text.Size.ToString)
                               Raise(CType(Help, Launcher.helpcentre).AboutLB, "OnMouseUp", Left)
                               Read.Add(Shown(Help))
                           End Sub)
