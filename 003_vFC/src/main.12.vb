@@ -88,6 +88,9 @@ Partial Public Class main
             'ST_ViewList's columns and set their width basing on data from the vFC_Reg's Things.
             'In case that ST_ViewList's column's Width isn't saved in the registry, set it to
             'a default value.
+            ' The columns stand from here on: Save_Settings saves only the ones that stand.
+            Me.ST_VL_Indx = New ViewListColumnHeader() : Me.ST_VL_Ques = New ViewListColumnHeader() : Me.ST_VL_OEla = New ViewListColumnHeader()
+            Me.ST_VL_AEla = New ViewListColumnHeader() : Me.ST_VL_Corr = New ViewListColumnHeader() : Me.ST_VL_Comp = New ViewListColumnHeader()
             With ST_ViewList.Columns
                 ' Question is added before No., so Columns(0) is Question and Columns(1) is No.
                 ' The row loader and the startup sort both rely on this order.

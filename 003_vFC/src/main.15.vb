@@ -37,6 +37,10 @@ Partial Public Class main
 #Region "Procedures"
 	Private Sub Load_FS_ViewList()
 		Try
+			' The columns stand from here on: Save_Settings saves only the ones that stand.
+			Me.FS_VL_Indx = New ViewListColumnHeader() : Me.FullStatColumnOrder = New ViewListColumnHeader() : Me.FS_VL_Ques = New ViewListColumnHeader()
+			Me.FS_VL_Answ = New ViewListColumnHeader() : Me.FS_VL_Uans = New ViewListColumnHeader() : Me.FS_VL_Corr = New ViewListColumnHeader()
+			Me.FS_VL_Elap = New ViewListColumnHeader()
 			With FS_ViewList.Columns
 				' The add order fixes each column's Index: Ques is 0 (the item text), then Indx 1,
 				' Answ 2, Uans 3, Corr 4, Elap 5, Order 6. FS_LoadSlot fills subitems in this

@@ -67,7 +67,12 @@ Public Class EboardTests
 
     Public Sub Keys()
         Dim Form As vFC.main = Started()
-        Dim Press = Sub(Key As Keys) GetType(Control).GetMethod("ProcessCmdKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form.QA_ViewList, {Message.Create(Form.QA_ViewList.Handle, &H100, New IntPtr(Key), IntPtr.Zero), Key})
+        ' A question selected in the list, which has the focus; a key goes to the focused control as
+        ' the message loop hands it on (WM_KEYDOWN).
+        Form.QA_ViewList.Focus()
+        Form.QA_ViewList.Items(0).Selected = True
+        Assert.Same(Form.QA_ViewList, Form.ActiveControl)
+        Dim Press = Sub(Key As Keys) Form.ActiveControl.PreProcessControlMessage(Message.Create(Form.ActiveControl.Handle, &H100, New IntPtr(Key), IntPtr.Zero))
         Assert.NotEmpty(Dialogs.Answering(DialogResult.Cancel, Sub() Press(Windows.Forms.Keys.F1)))
         Assert.NotEmpty(Dialogs.Answering(DialogResult.Cancel, Sub() Press(Windows.Forms.Keys.F2)))
         Press(Windows.Forms.Keys.F11)

@@ -183,7 +183,7 @@ Public Class StatsTests
     End Sub
 
     <Fact>
-    Public Sub FullStatsColumnWidthsAreKeptAcrossStarts()
+    Public Sub StatsColumnWidthsAndOrderAreKeptAcrossStarts()
         InProgram("StatsTests.ColumnWidths")
     End Sub
 
@@ -191,13 +191,22 @@ Public Class StatsTests
         Dim Form As vFC.main = AfterTwoQuizzes()
         Registry.SetValue("HKEY_CURRENT_USER\" & Settings & "\Config", "Pro_Clos", 0)
         Form.Load_Settings()
+        Click(Form.VP_Sta)
+        Form.ST_ViewList.Columns(0).Width = 230
+        Form.ST_ViewList.Columns(0).DisplayIndex = 3
         Click(Form.VP_FSt)
         Form.FS_ViewList.Columns(0).Width = 250
         Form.FS_ViewList.Columns(6).Width = 55
         Form.Close()
+        ' A session that opens neither view keeps what was set.
+        Dim Between As vFC.main = Startup()
+        Dialogs.Answering(DialogResult.Cancel, Sub() Between.Show())
+        Between.Close()
 
         Dim Again As vFC.main = Startup()
         Dialogs.Answering(DialogResult.Cancel, Sub() Again.Show())
+        Click(Again.VP_Sta)
+        Assert.Equal({230, 3}, {Again.ST_ViewList.Columns(0).Width, Again.ST_ViewList.Columns(0).DisplayIndex})
         Click(Again.VP_FSt)
         Assert.Equal(250, Again.FS_ViewList.Columns(0).Width)
         Assert.Equal(55, Again.FS_ViewList.Columns(6).Width)
