@@ -307,6 +307,10 @@ HideLauncher:
                     Launcher_Visibility(2)
                 End If
                 My.Forms.ConfigurationMain.ShowDialog()
+                ' Reset and Restart end the program from inside the dialog. Under Mono that ends the
+                ' dialog's message loop only and closes this window without FormClosed (its tray
+                ' icon would stay): both are done here.
+                If IsDisposed Then main_FormClosed(Me, Nothing) : End
             Else
                 If Hide_Show_MenuItem.Text = "Hide" Then
                     Launcher_Visibility(2)

@@ -193,16 +193,74 @@ Public Class ConfigurationTests
     End Sub
 
     <Fact>
-    Public Sub ResetRemovesTheProgramsSettingsAndExits()
+    Public Sub ResetRemovesTheProgramsSettingsAndEndsTheLauncher()
         InProgram("ConfigurationTests.Reset")
+        InProgram("ConfigurationTests.AfterReset")
     End Sub
 
     Public Sub Reset()
-        Dim Form As Launcher.main = Startup()
+        Unsaved()
         Registry.SetValue(Settings & "Launcher\Config", "Buttons", Color.Red.ToArgb)
-        Assert.Equal({"Reset all of Launcher's customisations?"}, Configure(Form, "Launcher", Sub(Dialog) Raise(Dialog.Controls("ResetBTN"), "OnMouseClick", Left), DialogResult.OK))
+        Run(Sub(Form)
+                ' Cancel keeps the settings and the Launcher.
+                Assert.Equal({"Reset all of Launcher's customisations?"}, Configure(Form, "Launcher", Sub(Dialog) Raise(Dialog.Controls("ResetBTN"), "OnMouseClick", Left), DialogResult.Cancel))
+                Assert.NotNull(Registry.GetValue(Settings & "Launcher\Config", "Buttons", Nothing))
+                Configure(Form, "Launcher", Sub(Dialog) Raise(Dialog.Controls("ResetBTN"), "OnMouseClick", Left), DialogResult.OK)
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The next start, once the Launcher has ended: no settings, and its window shown.
+    ''' </summary>
+    Public Sub AfterReset()
         Assert.Null(Registry.GetValue(Settings & "Launcher\Config", "Buttons", Nothing))
-        Assert.Empty(Application.OpenForms)
+        Registry.SetValue(Settings & "Launcher\Config", "Demand", 0)
+        Run(Sub(Form)
+                Assert.Equal("Hide1", Form.Hide_Show_MenuItem.Text & Form.Opacity)
+                Form.BypassClose = True
+                Form.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RestartNowEndsTheLauncherAndStartsANewOne()
+        File.Delete(Restarted)
+        ' The code asks for a restart only while a Launcher runs, which the job's process isn't named.
+        Running("Launcher", Sub()
+                                InProgram("ConfigurationTests.Restart")
+                                Dim Until As Date = Date.Now.AddSeconds(20)
+                                Do Until File.Exists(Restarted) OrElse Date.Now > Until
+                                    Threading.Thread.Sleep(200)
+                                Loop
+                            End Sub)
+        Assert.Equal("old ended, background saved, window shown", File.ReadAllText(Restarted))
+    End Sub
+
+    Private Shared ReadOnly Restarted As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "restarted")
+
+    ''' <summary>
+    ''' A change that asks for a restart, answered Restart now: the Launcher that Application.Restart
+    ''' starts runs this job again (its process id in RESTARTED_FROM) and reports what it finds.
+    ''' </summary>
+    Public Sub Restart()
+        Dim Old As String = Environment.GetEnvironmentVariable("RESTARTED_FROM")
+        If Old Is Nothing Then
+            Unsaved()
+            Environment.SetEnvironmentVariable("RESTARTED_FROM", Process.GetCurrentProcess.Id.ToString)
+            Dim Picture As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "back.png")
+            Using Back As New Bitmap(8, 4)
+                Back.Save(Picture, Imaging.ImageFormat.Png)
+            End Using
+            Run(Sub(Form) Configure(Form, "Launcher", Sub(Dialog) CType(Dialog.Controls("CustOptionsCmB"), ComboBox).SelectedItem = "Config Back", Picture, DialogResult.OK))
+        Else
+            Run(Sub(Form)
+                    File.WriteAllText(Restarted, String.Join(", ", If(Directory.Exists("/proc/" & Old), "old runs", "old ended"),
+                                                             If(Registry.GetValue(Settings & "Launcher\Config", "Config_Background", Nothing) Is Nothing, "no background", "background saved"),
+                                                             If(Form.Hide_Show_MenuItem.Text & Form.Opacity = "Hide1", "window shown", "window hidden")))
+                    Form.BypassClose = True
+                    Form.Close()
+                End Sub)
+        End If
     End Sub
 
     <Fact>
