@@ -67,12 +67,20 @@ Public Class EboardTests
 
     Public Sub Keys()
         Dim Form As vFC.main = Started()
-        ' A question selected in the list, which has the focus; a key goes to the focused control as
-        ' the message loop hands it on (WM_KEYDOWN).
-        Form.QA_ViewList.Focus()
-        Form.QA_ViewList.Items(0).Selected = True
-        Assert.Same(Form.QA_ViewList, Form.ActiveControl)
-        Dim Press = Sub(Key As Keys) Form.ActiveControl.PreProcessControlMessage(Message.Create(Form.ActiveControl.Handle, &H100, New IntPtr(Key), IntPtr.Zero))
+        ' A click on a question row, as the message loop hands it to the list's inner item window
+        ' (WM_LBUTTONDOWN/UP), gives the list the focus, also after a dialog has had it; a key then goes
+        ' to the list (WM_KEYDOWN).
+        Dim Rows As Control = CType(GetType(ListView).GetField("item_control", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form.QA_ViewList), Control)
+        Dim Row As Rectangle = Form.QA_ViewList.Items(0).Bounds
+        Dim Send = Sub(Target As Control, Msg As Integer, WParam As Integer, LParam As Integer)
+                       GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {Message.Create(Target.Handle, Msg, New IntPtr(WParam), New IntPtr(LParam))})
+                   End Sub
+        Dim Press = Sub(Key As Keys)
+                        Send(Rows, &H201, 1, (Row.Y + 2) << 16 Or (Row.X + 2))
+                        Send(Rows, &H202, 0, (Row.Y + 2) << 16 Or (Row.X + 2))
+                        Assert.True(Form.QA_ViewList.Focused)
+                        Form.QA_ViewList.PreProcessControlMessage(Message.Create(Form.QA_ViewList.Handle, &H100, New IntPtr(Key), IntPtr.Zero))
+                    End Sub
         Assert.NotEmpty(Dialogs.Answering(DialogResult.Cancel, Sub() Press(Windows.Forms.Keys.F1)))
         Assert.NotEmpty(Dialogs.Answering(DialogResult.Cancel, Sub() Press(Windows.Forms.Keys.F2)))
         Press(Windows.Forms.Keys.F11)
