@@ -338,8 +338,7 @@ Public Class ProfileTests
         AddHandler Ticker.Tick, Sub()
                                     Dim Dialog As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(Open) Open.Modal AndAlso Open.Visible)
                                     If Dialog Is Nothing Then Exit Sub
-                                    Dim Field = Dialog.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                    Seen.Add(If(Field Is Nothing, Dialog.Text, CStr(Field.GetValue(Dialog))))
+                                    Seen.Add(DialogText(Dialog))
                                     If Index < Replies.Length Then Replies(Index)(Dialog) Else Dialog.DialogResult = DialogResult.Cancel
                                     Index += 1
                                 End Sub
