@@ -21,6 +21,7 @@ Public Class CypherBTN
         End Get
         Set(value As Image)
             _NormIMG = value
+            ApplyNormIMG()
         End Set
     End Property
 
@@ -51,6 +52,7 @@ Public Class CypherBTN
         End Get
         Set(ByVal value As Image)
             _BaseIMG = value
+            ApplyNormIMG()
         End Set
     End Property
 
@@ -61,6 +63,7 @@ Public Class CypherBTN
         End Get
         Set(value As Boolean)
             _BackIMG = value
+            ApplyNormIMG()
         End Set
     End Property
 
@@ -117,6 +120,16 @@ Public Class CypherBTN
         Catch ex As Exception
         End Try
 
+    End Sub
+
+    Private Sub ApplyNormIMG()
+        If BackIMG Then
+            If BaseIMG Is Nothing Then Return
+            Me.BackgroundImage = BaseIMG
+            If NormIMG IsNot Nothing Then Me.Image = NormIMG
+        ElseIf NormIMG IsNot Nothing Then
+            Me.BackgroundImage = NormIMG
+        End If
     End Sub
 #End Region
 
@@ -178,7 +191,7 @@ Public Class CypherBTN
         Try
             With Me
                 ' The reset to NormIMG depends on PresIMG, not HoveIMG. A button given only a
-                ' hover image keeps showing it after a click or after the mouse leaves.
+                ' hover image keeps showing it after a click until the mouse leaves.
                 If PresIMG IsNot Nothing Then
                     If BackIMG Then
                         .BackgroundImage = BaseIMG
@@ -216,7 +229,7 @@ Public Class CypherBTN
 
         Try
             With Me
-                If PresIMG IsNot Nothing Then
+                If PresIMG IsNot Nothing OrElse HoveIMG IsNot Nothing Then
                     If BackIMG Then
                         .BackgroundImage = BaseIMG
                         .Image = NormIMG
