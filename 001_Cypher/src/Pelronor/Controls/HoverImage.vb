@@ -33,8 +33,8 @@ Public Class HoverImage
             Else
                 MyBase.WndProc(m)
             End If
-        Catch ex As Exception
-            ' Any failure is written to the console, and the message falls back to default
+        Catch ex As Exception When m.Msg = WM_SETCURSOR AndAlso ShowLink
+            ' A failure to set the hand cursor is written to the console, and the message falls back to default
             ' handling, so the control's own cursor is shown.
             Console.WriteLine(ex.ToString())
             MyBase.WndProc(m)
