@@ -446,10 +446,10 @@ Public Class TextFadeLabel
             With Me
                 Select Case .FadeMode
                     Case FadeModeType.FadeEnter
-                        ' The wait is counted in 50 ms ticks and must equal seconds * 1000 / 50
-                        ' exactly before stepping starts, so 1.5 s waits 30 ticks. This divisor
+                        ' The wait is counted in 50 ms ticks and must reach seconds * 1000 / 50
+                        ' before stepping starts, so 1.5 s waits 30 ticks. This divisor
                         ' has to stay in step with the timer interval.
-                        If TrackFadeWaitEnter = fadeWaitEnter * 1000 / 50 Then
+                        If TrackFadeWaitEnter >= fadeWaitEnter * 1000 / 50 Then
                             Dim tmpTextOpacity As Integer = .TextOpacity + fadeIncrement
                             If tmpTextOpacity < (.MaximumTextOpacity + 1) Then
                                 .TextOpacity = tmpTextOpacity
@@ -462,7 +462,7 @@ Public Class TextFadeLabel
                         End If
 
                     Case FadeModeType.FadeExit
-                        If TrackFadeWaitExit = fadeWaitExit * 1000 / 50 Then
+                        If TrackFadeWaitExit >= fadeWaitExit * 1000 / 50 Then
                             Dim tmpTextOpacity = .TextOpacity - fadeIncrement
                             If tmpTextOpacity > (.MinimumTextOpacity - 1) Then
                                 .TextOpacity = tmpTextOpacity
