@@ -74,7 +74,7 @@ Public Class Compression
         Try
 
             '' open the file to decompress
-            sourceStream = New FileStream(sourceFile, FileMode.Open)
+            sourceStream = New FileStream(sourceFile, FileMode.Open, FileAccess.Read, FileShare.Read)
 
             '' Create GZipStream to read and decompress the file
             decompressedStream = New GZipStream(sourceStream, CompressionMode.Decompress, True)
@@ -120,6 +120,9 @@ Public Class Compression
             '' infinite loop - we will exit the loop manually when no more bytes are read
             While True
 
+                '' grow the buffer when the data runs past the size given in the trailer
+                If offset + bufferSize > gzipBuffer.Length Then Array.Resize(gzipBuffer, gzipBuffer.Length * 2 + bufferSize)
+
                 '' bytes read holds the total number of decompressed bytes written to our byte buffer
                 Dim bytesRead As Integer = decompressedStream.Read(gzipBuffer, offset, bufferSize)
 
@@ -145,10 +148,9 @@ Public Class Compression
             destinationStream.Flush()
 
         Catch outer As Exception
-            ' Every failure is swallowed, including a corrupt stream or a trailer smaller than the
-            ' data, and the destination may then be missing. FileMode.Open without an access
-            ' argument requests read-write, so a read-only source also ends here.
-            Return
+            ' Every failure, such as a corrupt or truncated stream, reaches the caller after the
+            ' Finally block runs, and the destination may then be missing.
+            Throw
 
         Finally
 
