@@ -12,7 +12,9 @@ Public Class Windows_Registry
     ''' </summary>
     Public Shared Function KeyExists(ByVal Loc As String, ByVal SubKeyName As String) As Boolean
         On Error Resume Next
-        Dim aryKeys() As String = Registry.CurrentUser.OpenSubKey(Loc).GetSubKeyNames
+        Dim rkKey As RegistryKey = Registry.CurrentUser.OpenSubKey(Loc)
+        Dim aryKeys() As String = rkKey.GetSubKeyNames
+        rkKey.Close()
         For Each strKey As String In aryKeys
             If String.Compare(strKey, SubKeyName, True) = 0 Then Return True
         Next
@@ -21,18 +23,22 @@ Public Class Windows_Registry
 
     Public Shared Function ValueExists(ByVal Loc As String, ByVal Val As String) As Boolean
         On Error Resume Next
-        Dim aryKeys() As String = Registry.CurrentUser.OpenSubKey(Loc).GetValueNames
+        Dim rkKey As RegistryKey = Registry.CurrentUser.OpenSubKey(Loc)
+        Dim aryKeys() As String = rkKey.GetValueNames
         For Each strKey As String In aryKeys
             If strKey = Val Then
                 ' A value that exists still reports False when its data compares equal to Nothing,
                 ' that is, to its type's default.
-                If Registry.CurrentUser.OpenSubKey(Loc).GetValue(Val, Nothing) = Nothing Then
+                If rkKey.GetValue(Val, Nothing) = Nothing Then
+                    rkKey.Close()
                     Return False
                 Else
+                    rkKey.Close()
                     Return True
                 End If
             End If
         Next
+        rkKey.Close()
         Return False
     End Function
 
