@@ -67,9 +67,8 @@ Public Class EHF
             End If
 
         Catch ex As Exception
-            ' On failure the error text is returned in place of a path, and it has the same type
-            ' as a valid result.
-            Return ErrorToString()
+            ' On failure Nothing is returned, the same as when no EHF is found.
+            Return Nothing
         End Try
     End Function
 
