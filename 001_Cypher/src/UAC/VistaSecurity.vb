@@ -90,7 +90,7 @@ LD:
                 BTN.FlatStyle = FlatStyle.System
                 SendMessage(BTN.Handle, BCM_SETSHIELD, 0, &HFFFFFFFFUI)
             ElseIf IsAdmin() = True Then
-                SendMessage(BTN.Handle, 0, 0, 0)
+                SendMessage(BTN.Handle, BCM_SETSHIELD, 0, 0)
             End If
         End If
     End Sub
@@ -100,11 +100,11 @@ LD:
             ' call tries again.
             Static _UACShieldSmall As Bitmap = Nothing
             If _UACShieldSmall Is Nothing Then
-                Dim btnElevate As New Button
+                Using btnElevate As New Button
                 btnElevate.Text = " "
                 btnElevate.Size = New Size(50, 50)
                 Call VistaSecurity.AddShieldToButton(btnElevate)
-                Dim btnImage As New Bitmap(50, 50)
+                Using btnImage As New Bitmap(50, 50)
                 'For Reasons I don't understand, you must call .Refresh() for DrawToBitmap() to work.
                 btnElevate.Refresh()
                 btnElevate.DrawToBitmap(btnImage, New Rectangle(0, 0, 50, 50))
@@ -135,8 +135,11 @@ LD:
                 Dim width As Integer = right - left + 1
                 Dim height As Integer = bottom - top + 1
                 _UACShieldSmall = New Bitmap(width, height)
-                Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(_UACShieldSmall)
+                Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(_UACShieldSmall)
                 g.DrawImage(btnImage, 0, 0, New Rectangle(left, top, width, height), System.Drawing.GraphicsUnit.Pixel)
+                End Using
+                End Using
+                End Using
             End If
             Return _UACShieldSmall
         Catch ex As Exception
