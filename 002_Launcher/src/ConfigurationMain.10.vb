@@ -24,6 +24,8 @@ Partial Public Class ConfigurationMain
 
 #Region "Methods"
 
+    Private CheckListApplying As Boolean = False
+
     Private Sub Control_CheckListStateChanged(sender As Object, e As ItemCheckEventArgs)
         ' With On Error Resume Next, any failing statement is skipped and the next one runs, so a
         ' failed registry write does not stop the steps below.
@@ -33,7 +35,10 @@ Partial Public Class ConfigurationMain
             ' being chosen, not the current one.
             sender.checkstate = e.NewValue
         ElseIf TypeOf sender Is CheckedListBox Then
-            sender.GetItemCheckState(e.Index) = e.NewValue
+            If CheckListApplying Then Exit Sub
+            CheckListApplying = True
+            DirectCast(sender, CheckedListBox).SetItemCheckState(e.Index, e.NewValue)
+            CheckListApplying = False
         End If
         Control_CheckStateChanged(sender, e)
         RestartSettings()
