@@ -130,6 +130,7 @@ Partial Public Class ConfigurationMain
             Duration_Switch(sender, e, True)
             Control_MouseHover(sender, e)
         ElseIf sender.Name.ToString.StartsWith("UC20") And sender.Name.ToString.EndsWith("MI") Then
+            Dim UC20_DefaultOpen As Boolean = Controls("UC20_DefaultNUD").Visible
             Hide_Aux(sender, e)
             With DirectCast(Controls("UC20_DefaultNUD"), NumericUpDown)
                 .Enabled = False
@@ -153,7 +154,7 @@ Partial Public Class ConfigurationMain
             ElseIf UC20_ConversionGroupSTR = "Den" Then
                 UC20_DefaultDUD_Des = "Set the default density unit."
             End If
-            If Controls("UC20_DefaultNUD").Visible Then
+            If UC20_DefaultOpen Then
                 Control_MouseClick(New MenuItem With {.Name = "UC20_DefaultBTN"}, New MouseEventArgs(Windows.Forms.MouseButtons.Right, 1, 0, 0, 0))
             End If
             With DirectCast(Controls("UC20_IntLB"), Label)
@@ -341,7 +342,9 @@ Partial Public Class ConfigurationMain
                     ' give 3 slots. CInt rounds halves to even, so 20 values give 2. If the subkey
                     ' is absent, the assignment is skipped, the count stays 0 and the list stays
                     ' empty.
-                    QC_EX_INT = CInt(Registry.CurrentUser.OpenSubKey("Software\Pelronor\Unit Converter\Quick_Convert").ValueCount / 8)
+                    Dim QC_Key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Pelronor\Unit Converter\Quick_Convert")
+                    QC_EX_INT = CInt(QC_Key.ValueCount / 8)
+                    QC_Key.Close()
                     For i As Integer = 1 To QC_EX_INT
                         ' Slots lacking either unit string are left out, so a list position need
                         ' not equal its slot number.
@@ -353,15 +356,19 @@ Partial Public Class ConfigurationMain
             ElseIf sender.Name = "UC25_PROMI" Then
                 With DirectCast(Controls("UC25_Option_ListCB"), CheckedListBox)
                     UC25_Option_ListCB_Des = "Export Profile Settings"
+                    .Items.Clear()
                     .Tag = "PRO"
 
                     ' The converter assembly is loaded from the path stored under the "Unit
                     ' Converter" value in the local-machine key. Its Export_PRO member is then
                     ' invoked on type Converter.main with a single string argument.
+                    Err.Clear()
                     Dim Converter_Asse As Assembly = Assembly.LoadFrom(CStr(Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher", "Unit Converter", Nothing)))
                     Dim ConverterM_TY As Type = Converter_Asse.GetType("Converter.main")
                     ConverterM_TY.InvokeMember("Export_PRO", BindingFlags.InvokeMethod, Type.DefaultBinder, "", New Object() {"2.0.0.0"})
-                    .Items.AddRange(New Object() {"Profile Settings", "Quick-Conversion Slots"})
+                    If Err.Number = 0 Then
+                        .Items.AddRange(New Object() {"Profile Settings", "Quick-Conversion Slots"})
+                    End If
                 End With
             End If
         End If
