@@ -67,7 +67,7 @@ Partial Public Class ConfigurationMain
 		' value leaves the rest of the setup intact.
 		On Error Resume Next
 		If Not FileIO.FileSystem.FileExists(Registry.GetValue(main.RegSTR, "CoreSTR", main.CoreSTR) & "Interop.IWshRuntimeLibrary.dll") Then
-			Close()
+			AddHandler Me.Load, AddressOf Close_OnLoad
 		End If
 		Program = main.MiddleLB.Text
 		Program_Path = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher", Program, Nothing)
@@ -152,6 +152,10 @@ Partial Public Class ConfigurationMain
 		Me.SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer, True)
 	End Sub
 
+	Private Sub Close_OnLoad(sender As Object, e As EventArgs)
+		Close()
+	End Sub
+
 	''' <summary>
 	''' Builds the page for Program: the controls common to every program (Config_CommonPage), their
 	''' descriptions, and the program's own (Load_Page).
@@ -173,6 +177,7 @@ Partial Public Class ConfigurationMain
 			HorLine_Clr = Color.FromArgb(Registry.GetValue(main.RegSTR & Program & "\Config", "HorLine", Color.Gainsboro.ToArgb))
 			' A Pen keeps the colour it was made with, so it is rebuilt whenever HorLine_Clr
 			' changes.
+			If HorLine_Pen IsNot Nothing Then HorLine_Pen.Dispose()
 			HorLine_Pen = New Pen(HorLine_Clr, 1)
 			Description_Clr = Color.FromArgb(Registry.GetValue(main.RegSTR & Program & "\Config", "Description", Color.DimGray.ToArgb))
 			' A stored 0 is transparent black. It is treated as unset and replaced by the default.
@@ -187,6 +192,7 @@ Partial Public Class ConfigurationMain
 			End If
 			If HorLine_Clr.ToArgb = 0 Then
 				HorLine_Clr = Color.Gainsboro
+				If HorLine_Pen IsNot Nothing Then HorLine_Pen.Dispose()
 				HorLine_Pen = New Pen(HorLine_Clr, 1)
 			End If
 			If Description_Clr.ToArgb = 0 Then
@@ -200,6 +206,7 @@ Partial Public Class ConfigurationMain
 					Text_Clr = Color.Goldenrod
 					HorLine_Clr = Color.Goldenrod
 					Description_Clr = Color.Goldenrod
+					If HorLine_Pen IsNot Nothing Then HorLine_Pen.Dispose()
 					HorLine_Pen = New Pen(HorLine_Clr, 1)
 				End If
 			ElseIf Program = "vFlash Card" Then
@@ -207,10 +214,12 @@ Partial Public Class ConfigurationMain
 				If ver >= CStr(2000) Then
 					' An alpha of 50 out of 255 makes the line faint.
 					HorLine_Clr = Color.FromArgb(50, 117, 126, 131)
+					If HorLine_Pen IsNot Nothing Then HorLine_Pen.Dispose()
 					HorLine_Pen = New Pen(HorLine_Clr, 1)
 					LButtons_Clr = Color.FromArgb(117, 126, 131)
 					Text_Clr = Color.FromArgb(117, 126, 131)
 					Description_Clr = Color.FromArgb(117, 126, 131)
+					If HorLine_Pen IsNot Nothing Then HorLine_Pen.Dispose()
 					HorLine_Pen = New Pen(HorLine_Clr, 1)
 				End If
 			End If
