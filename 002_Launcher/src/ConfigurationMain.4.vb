@@ -170,7 +170,9 @@ Partial Public Class ConfigurationMain
                         ' The image is saved to the registry before the view changes. A file that
                         ' cannot be loaded as an image throws here and goes to DebugSub, and
                         ' nothing is saved.
-                        Registry.SetValue(main.RegSTR & Program & "\Config", "Config_Background", Cypher_BytesfromImage(Image.FromFile(OpenFile.FileName)))
+                        Using Img As Image = Image.FromFile(OpenFile.FileName)
+                            Registry.SetValue(main.RegSTR & Program & "\Config", "Config_Background", Cypher_BytesfromImage(Img))
+                        End Using
 
                         ' The wallpaper tool from version 1300 is updated in place and notified.
                         ' Any other program restarts the settings window to reload the stored
@@ -230,7 +232,9 @@ Partial Public Class ConfigurationMain
                     End With
 
                     If OpenFile.ShowDialog() = DialogResult.OK Then
-                        Registry.SetValue(main.RegSTR & Program & "\Config", "Main_Background", Cypher_BytesfromImage(Image.FromFile(OpenFile.FileName)))
+                        Using Img As Image = Image.FromFile(OpenFile.FileName)
+                            Registry.SetValue(main.RegSTR & Program & "\Config", "Main_Background", Cypher_BytesfromImage(Img))
+                        End Using
 
                         If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                             Pelronor.Communication.PelronorMessaging.PelronorSendMessage(Pelronor.Communication.PelronorMessaging.AppList.WallpaperSwitcher, 1300, "ws0a03")
@@ -363,12 +367,15 @@ Partial Public Class ConfigurationMain
                     Me.HorLine_Clr = ColorDia.Color
                     ' The line colour is kept in the pen, so a new pen is needed for the change to
                     ' show when the form is next painted.
+                    If Not Me.HorLine_Pen Is Nothing Then Me.HorLine_Pen.Dispose()
                     Me.HorLine_Pen = New Pen(HorLine_Clr, 1)
                     ColorDia.Dispose()
 
                     ' Base OnPaint raises Paint, so the form's paint handlers redraw with the new
                     ' pen. The clip rectangle covers 469 by 174 pixels from the top-left.
-                    MyBase.OnPaint(New System.Windows.Forms.PaintEventArgs(Me.CreateGraphics, New Rectangle(0, 0, 469, 174)))
+                    Using Gfx As Graphics = Me.CreateGraphics
+                        MyBase.OnPaint(New System.Windows.Forms.PaintEventArgs(Gfx, New Rectangle(0, 0, 469, 174)))
+                    End Using
                 End If
 
             ElseIf sender.Text = "Description" Then
@@ -438,6 +445,7 @@ Partial Public Class ConfigurationMain
                     Registry.SetValue(main.RegSTR & Program & "\Config", "!Icon", "Ico5")
                     Dim RegSub As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True)
                     RegSub.DeleteValue("Icon")
+                    RegSub.Close()
                     ' The Launcher's own windows and tray icon are updated directly rather than
                     ' through a restart.
                     If Program = "Launcher" Then 'This unless block handles resetting the icons in HelpCentre and Main windows.
@@ -497,7 +505,7 @@ Partial Public Class ConfigurationMain
                 If Not Information.IsNothing(Registry.GetValue(Prog_Config_RegSTR, "Config_Background", Nothing)) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Config_Background")
                 ' The current background is released before a default is assigned or the window
                 ' restarts.
-                If Not Me.BackgroundImage Is Nothing Then Me.BackgroundImage.Dispose()
+                If Not Me.BackgroundImage Is Nothing Then Me.BackgroundImage.Dispose() : Me.BackgroundImage = Nothing
 
                 If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                     Select Case Program.ToLower
@@ -598,7 +606,9 @@ Partial Public Class ConfigurationMain
 
                 Me.HorLine_Pen = New Pen(HorLine_Clr, 1)
 
-                MyBase.OnPaint(New System.Windows.Forms.PaintEventArgs(Me.CreateGraphics, New Rectangle(0, 0, 469, 174)))
+                Using Gfx As Graphics = Me.CreateGraphics
+                    MyBase.OnPaint(New System.Windows.Forms.PaintEventArgs(Gfx, New Rectangle(0, 0, 469, 174)))
+                End Using
 
             ElseIf sender.Text = "Description" Then
                 If Not Information.IsNothing(Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", False).GetValue("Description")) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Description")
