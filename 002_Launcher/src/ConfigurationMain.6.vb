@@ -15,14 +15,14 @@ Partial Public Class ConfigurationMain
 #End Region
 
     Protected Friend Sub LocateBTN_Click(sender As Object, e As MouseEventArgs)
+        Dim OFD As New OpenFileDialog
         Try
             ' Right-clicks are ignored, so only other mouse buttons open the file dialog.
             If e.Button = Windows.Forms.MouseButtons.Right Then
                 Exit Sub
             End If
-            Dim OFD As New OpenFileDialog
             With OFD
-                .DefaultExt = "Pelronor Theme File|*.et"
+                .DefaultExt = "et"
                 .Filter = "Pelronor Theme File|*.et"
                 If FileIO.FileSystem.DirectoryExists("C:\Users\All Users\Pelronor\" & Program & "\Themes") = True Then
                     .InitialDirectory = "C:\Users\All Users\Pelronor\" & Program & "\Themes"
@@ -37,9 +37,9 @@ Partial Public Class ConfigurationMain
                 ' Two theme formats are accepted: a plain XML file rooted at "Root", or a DataSet
                 ' file rooted at "PackageTheme". Any other root returns without a message.
                 If XMLDoc.Root.Name.LocalName = "Root" Then
-                    ' Required is compared to Program_Version as strings, so the check follows
-                    ' character order rather than numeric version order.
-                    If XMLDoc.Element("Root").Element("Application").Value.ToString = Program And Program_Version >= XMLDoc.Element("Root").Element("Required").Value.ToString Then
+                    ' Required is compared to Program_Version as version numbers, so the check
+                    ' follows numeric version order.
+                    If XMLDoc.Element("Root").Element("Application").Value.ToString = Program AndAlso New Version(Program_Version) >= New Version(XMLDoc.Element("Root").Element("Required").Value.ToString) Then
                         ' The text for this confirmation reads every descriptive element first. If
                         ' one of those elements is missing, the exception is raised before any
                         ' registry value is written.
@@ -166,11 +166,13 @@ Partial Public Class ConfigurationMain
                     Exit Sub
                 End If
             End If
-            OFD.Dispose()
         Catch ex As Exception
-            ' Every failure, including a malformed file or a rejected registry write, ends up only
-            ' in the console. The user sees no message.
+            ' Every failure, including a malformed file or a rejected registry write, is written
+            ' to the console and shown to the user.
             Console.WriteLine(ex.ToString)
+            MessageBox.Show(ex.Message, Program & " - Install Theme", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            OFD.Dispose()
         End Try
     End Sub
 
