@@ -115,7 +115,8 @@ Partial Public Class ConfigurationMain
                             ' numbered from zero without gaps. With three subkeys it checks "Slot
                             ' : 00", "Slot : 01" and "Slot : 02". A slot numbered past the count
                             ' is never listed.
-                            For i = 0 To Registry.CurrentUser.OpenSubKey(KPath, False).SubKeyCount - 1
+                            Using ArchKey As RegistryKey = Registry.CurrentUser.OpenSubKey(KPath, False)
+                            For i = 0 To If(ArchKey Is Nothing, 0, ArchKey.SubKeyCount) - 1
                                 ' Pads to two digits, so 7 becomes "Slot : 07" and 12 stays "Slot
                                 ' : 12". From 100 upward the name has three digits.
                                 If (i < 10) Then
@@ -138,6 +139,7 @@ Partial Public Class ConfigurationMain
                                 End If
 
                             Next
+                            End Using
 
                             'Check if the listbox selection is present.
                             If Registry.GetValue(Prog_RegSTR, "SLC_Arch", Nothing) = Nothing = False Then
@@ -495,7 +497,7 @@ Partial Public Class ConfigurationMain
                             If Not File.Exists(CStr(Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher", "Unit Converter", Nothing))) Then
                             Else
 
-                                If .SelectedItems.Count > 0 Then 'If the user selected one or more items - perform the operation.
+                                If .CheckedItems.Count > 0 Then 'If the user checked one or more items - perform the operation.
 
                                     Try
 
