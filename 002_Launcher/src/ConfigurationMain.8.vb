@@ -442,7 +442,7 @@ Partial Public Class ConfigurationMain
                                     ' it is toggled, so the message below is addressed using the
                                     ' name in effect before the change; the title is re-read
                                     ' afterwards.
-                                    If CInt(GetValue(Prog_Config_RegSTR, "Retro", BX_ReturnSTR)) = 1 Then
+                                    If CInt(GetValue(Prog_Config_RegSTR, "Retro", 0)) = 1 Then
                                         BX_ParentManager = "Wallpaper Switcher"
                                     Else : BX_ParentManager = BX_ReturnSTR
                                     End If
