@@ -159,7 +159,7 @@ Partial Public Class ConfigurationMain
         If Program = "Sight" Then
             'Application Specific (Sight)
             With CType(Me.Controls("S_ExtensionList"), CheckedListBox)
-                Dim Extension As String = Nothing
+                Dim Extension As String = ""
                 Dim LBCount As Integer
                 For LBCount = 0 To .Items.Count - 1
                     If .GetItemChecked(LBCount) = True Then
@@ -168,7 +168,7 @@ Partial Public Class ConfigurationMain
                 Next
                 ' This drops the trailing "|". For example, checked "JPG" and "PNG" are saved as
                 ' "jpg|png".
-                Extension = Extension.Remove(Extension.Length - 1)
+                If Extension.Length > 0 Then Extension = Extension.Remove(Extension.Length - 1)
                 Registry.SetValue(Prog_RegSTR, "FT", Extension, RegistryValueKind.String)
             End With
         ElseIf Program = "Milestone Archiver" Then
