@@ -19,26 +19,26 @@ Partial Public Class config
 #Region "Locate"
     Protected Friend Sub LocateBTN_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) 'Locate Button
         ' Any exception after this, such as a malformed file, a missing element or a value the
-        ' registry rejects, is skipped, and execution goes on with the next statement.
-        On Error Resume Next
+        ' registry rejects, goes to the handler at the end of this sub, which shows a message.
+        On Error GoTo LocateError
         ' Right clicks are ignored, and only other buttons open the dialog.
         If e.Button = MouseButtons.Right Then Exit Sub
         Dim Locate As New OpenFileDialog
         With Locate
-            .DefaultExt = "Pelronor Theme File|*.et"
+            .DefaultExt = "et"
             .Filter = "Pelronor Theme File|*.et"
             If FileIO.FileSystem.DirectoryExists("C:\Users\All Users\Pelronor\" & Program & "\Themes") Then
                 .InitialDirectory = "C:\Users\All Users\Pelronor\" & Program & "\Themes"
             Else
-                .InitialDirectory = CStr(0)
+                .InitialDirectory = String.Empty
             End If
             .Title = Program & " - Locate Theme"
         End With
         If Locate.ShowDialog = DialogResult.OK Then
             Dim doc As XDocument = XDocument.Load(Locate.FileName)
             If doc.Root.Name.LocalName = "Root" Then
-                ' Versions are compared as strings, character by character, not as numbers.
-                If (doc.Element("Root").Element("Application").Value.ToString = Program) And (Program_Version >= doc.Element("Root").Element("Required").Value.ToString) Then
+                ' Versions are compared as version numbers, part by part.
+                If (doc.Element("Root").Element("Application").Value.ToString = Program) And (New Version(Program_Version) >= New Version(doc.Element("Root").Element("Required").Value.ToString)) Then
                     If main.PresetMode_Text(vbNewLine & "Theme Name: " & doc.Element("Root").Element("Theme").Value.ToString & vbNewLine _
                                               & "Author: " & doc.Element("Root").Element("Author").Value.ToString & vbNewLine _
                                               & "Application: " & doc.Element("Root").Element("Application").Value.ToString & vbNewLine _
@@ -77,7 +77,7 @@ Partial Public Class config
 
             ElseIf doc.Root.Name.LocalName = "PackageTheme" Then
                 ' This re-arms the same handler for the PackageTheme branch.
-                On Error Resume Next
+                On Error GoTo LocateError
                 Dim Theme As New PackageTheme
                 Theme.ReadXml(Locate.FileName, XmlReadMode.IgnoreSchema)
                 ' A file whose table has no rows writes nothing and shows no message.
@@ -88,12 +88,12 @@ Partial Public Class config
                         ' is optional and written only when present, so an absent field keeps its
                         ' current registry value.
                         If Not .IsThemeNull And Not .IsAuthorNull And Not .IsApplicationNull And Not .IsRequiredNull Then
-                            If (.Application = Program) And (.Required <= Program_Version) Then
+                            If (.Application = Program) And (New Version(.Required) <= New Version(Program_Version)) Then
                                 If main.PresetMode_Text(vbNewLine & "Theme Name: " & .Theme & vbNewLine _
                                               & "Author: " & .Author & vbNewLine _
                                               & "Application: " & .Application & vbNewLine _
                                               & "Required Version: " & .Required & vbNewLine _
-                                              & "Comment: " & .Comment & vbNewLine & vbNewLine, 2, Nothing) = DialogResult.OK Then
+                                              & "Comment: " & If(.IsCommentNull, String.Empty, .Comment) & vbNewLine & vbNewLine, 2, Nothing) = DialogResult.OK Then
                                     If Not .IsIconNull Then
                                         Registry.SetValue(Prog_Config_RegSTR, "!Icon", .Icon, RegistryValueKind.String)
                                     End If
@@ -113,7 +113,7 @@ Partial Public Class config
                                         Registry.SetValue(Prog_Config_RegSTR, "Description", .Description, RegistryValueKind.DWord)
                                     End If
 
-                                    If (.Application = Program) And (.Required <= Program_Version) Then
+                                    If (.Application = Program) And (New Version(.Required) <= New Version(Program_Version)) Then
                                         If (Program = "Wallpaper Switcher") And (Program_Version >= "1.1.0.0") Then
                                             If Not .IsConfig_BackNull Then
                                                 ' These two values are stored as Binary, unlike the
@@ -162,6 +162,9 @@ Partial Public Class config
             End If
         End If
         Locate.Dispose()
+        Exit Sub
+LocateError:
+        main.PresetMode_Text("991", 3, "Corrupt Theme File")
     End Sub
 #End Region
 

@@ -115,6 +115,10 @@ Public Class PackageTheme
             End Set
         End Property
 
+        Public Function IsCommentNull() As Boolean
+            Return IsNull("Comment")
+        End Function
+
         Public Property Icon() As String
             Get
                 Return Me("Icon")
