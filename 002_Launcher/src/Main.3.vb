@@ -72,18 +72,19 @@ Err:
 
     Protected Friend Sub Critical_ComponentSearch()
         On Error Resume Next
-        Dim Version As Byte
+        Dim Version As System.Version
         Dim Err_Ttl As String = "Launcher - Fatal Error"
         ' CoreSTR must be set before this runs. Every missing or outdated part ends the program.
         If FileIO.FileSystem.FileExists(CoreSTR & "\Cypher.dll") = False Then
             MessageBox.Show("Error Code: #84 - Critical Component Not Found", Err_Ttl, MessageBoxButtons.OK, MessageBoxIcon.Error)
             GoTo Terminate
         Else
-            ' The dots are stripped, so "1.4.1" becomes 141 and passes, while "1.4.0" becomes 140
-            ' and fails. If the conversion fails, Resume Next leaves Version at 0, which also
+            ' The product version parts are compared, so "1.4.1" or later passes, while "1.4.0"
+            ' fails. If reading fails, Resume Next leaves Version as Nothing, which also
             ' fails.
-            Version = CByte(FileVersionInfo.GetVersionInfo(CoreSTR & "\Cypher.dll").ProductVersion.Replace(".", ""))
-            If Version < 141 Then
+            Dim Core_Info As FileVersionInfo = FileVersionInfo.GetVersionInfo(CoreSTR & "\Cypher.dll")
+            Version = New System.Version(Core_Info.ProductMajorPart, Core_Info.ProductMinorPart, Core_Info.ProductBuildPart, Core_Info.ProductPrivatePart)
+            If Version < New System.Version(1, 4, 1) Then
                 MessageBox.Show("Error Code: #84 - Critical Component Not Found", Err_Ttl, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GoTo Terminate
             End If
@@ -146,9 +147,9 @@ Terminate:
                 Installed.Text = "Yes"
                 VerNo.Text = FileVersionInfo.GetVersionInfo(ProgramLocation).FileVersion.ToString()
                 Try
-                    If VerNo.ToString().Replace(".", "") < LatestVerNo.ToString().Replace(".", "") Or Installed.Text = "No" Then
+                    If New System.Version(VerNo.Text) < New System.Version(LatestVerNo.Text) Or Installed.Text = "No" Then
                         VerNo.ForeColor = Launcher_Module.Pelronor_Red
-                    ElseIf VerNo.ToString().Replace(".", "") >= LatestVerNo.ToString().Replace(".", "") Then
+                    ElseIf New System.Version(VerNo.Text) >= New System.Version(LatestVerNo.Text) Then
                         VerNo.ForeColor = Color.Black
                     End If
                 Catch ex As Exception
@@ -224,7 +225,7 @@ HideLauncher:
                     Hide_Show_MenuItem.Text = "Show"
                 End If
                 If Registry.GetValue(RegSTR & "Launcher", "Minimize", 0) = 2 Then
-                    If CBool(Registry.GetValue(RegSTR & "Launcher", "MinimizeVal", 0)) Then
+                    If Hide_Show_MenuItem.Text = "Hide" Then
                         Registry.SetValue(RegSTR & "Launcher", "MinimizeVal", 1)
                     Else
                         Registry.SetValue(RegSTR & "Launcher", "MinimizeVal", 0)
