@@ -57,6 +57,20 @@ Public Module PelronorMessaging
     End Enum
 
     ''' <summary>
+    ''' Compares the installed version part by part with the digits of ver, so 1200 means 1.2.0.0.
+    ''' </summary>
+    Private Function MeetsVersion(ByVal info As FileVersionInfo, ByVal ver As Integer) As Boolean
+        Dim parts() As Integer = {info.FileMajorPart, info.FileMinorPart, info.FileBuildPart, info.FilePrivatePart}
+        Dim digits As String = ver.ToString()
+        For i As Integer = 0 To digits.Length - 1
+            Dim part As Integer = If(i < parts.Length, parts(i), 0)
+            Dim wanted As Integer = AscW(digits(i)) - AscW("0"c)
+            If part <> wanted Then Return part > wanted
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
     ''' Only locates the switcher window and stores its handle in ReceiverWindow. True means the
     ''' installed file version passed, even if FindWindow found no window and returned IntPtr.Zero.
     ''' A ver below 1200, a missing file or an older version give False.
@@ -69,7 +83,7 @@ Public Module PelronorMessaging
 
                 If System.IO.File.Exists(InstallStr) Then
                     CoreVer = FileVersionInfo.GetVersionInfo(InstallStr).FileVersion
-                    If CType(CoreVer.Replace(".", ""), Integer) >= ver Then
+                    If MeetsVersion(FileVersionInfo.GetVersionInfo(InstallStr), ver) Then
                         If CInt(Registry.GetValue("HKEY_CURRENT_USER\Software\Pelronor\Wallpaper Switcher\Config", "Retro", 1)) = 1 Then
                             appTitle = "Wallpaper Switcher"
                         Else
@@ -100,7 +114,7 @@ Public Module PelronorMessaging
 
                 If System.IO.File.Exists(InstallStr) Then
                     CoreVer = FileVersionInfo.GetVersionInfo(InstallStr).FileVersion
-                    If CType(CoreVer.Replace(".", ""), Integer) >= ver Then
+                    If MeetsVersion(FileVersionInfo.GetVersionInfo(InstallStr), ver) Then
                         If overrideAppTitle = False Then
                             If CInt(Registry.GetValue("HKEY_CURRENT_USER\Software\Pelronor\Wallpaper Switcher\Config", "Retro", 1)) = 1 Then
                                 appTitle = "Wallpaper Switcher"
