@@ -144,6 +144,7 @@ Partial Public Class config
         Config_Clr = Color.FromArgb(CInt(Registry.GetValue(main.RegSTR & Program & "\Config", "Config", Color.Silver.ToArgb)))
         Text_Clr = Color.FromArgb(CInt(Registry.GetValue(main.RegSTR & Program & "\Config", "Text", Color.FromArgb(64, 64, 64).ToArgb)))
         HorLine_Clr = Color.FromArgb(CInt(Registry.GetValue(main.RegSTR & Program & "\Config", "HorLine", Color.Gainsboro.ToArgb)))
+        HorLine_Pen.Dispose()
         HorLine_Pen = New Pen(HorLine_Clr, 1)
         Description_Clr = Color.FromArgb(CInt(Registry.GetValue(main.RegSTR & Program & "\Config", "Description", Color.DimGray.ToArgb)))
         ' An ARGB value of 0 (fully transparent black) is treated as unset, whether it came from a
@@ -250,7 +251,11 @@ Partial Public Class config
             Try
                 ' Parses as (value = Nothing) = False, so DeleteValue runs only when a Run entry
                 ' exists. Otherwise it would throw.
-                If Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Run", Program, Nothing) = Nothing = False Then Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True).DeleteValue(Program)
+                If Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Run", Program, Nothing) = Nothing = False Then
+                    Using RunKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
+                        RunKey.DeleteValue(Program)
+                    End Using
+                End If
             Catch ex As Exception
             End Try
         End If
