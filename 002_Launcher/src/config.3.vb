@@ -133,7 +133,9 @@ Partial Public Class config
                 If Config_BackDOI.ShowDialog = Windows.Forms.DialogResult.OK Then
                     ' The image is stored as the bytes returned by Cypher_BytesfromImage.
                     ' Backgrounds take effect only after RestartSettings.
-                    Registry.SetValue(main.RegSTR + Program + "\Config", "Config_Background", Cypher_BytesfromImage(Bitmap.FromFile(Config_BackDOI.FileName)))
+                    Dim Config_BackIMG As Image = Bitmap.FromFile(Config_BackDOI.FileName)
+                    Registry.SetValue(main.RegSTR + Program + "\Config", "Config_Background", Cypher_BytesfromImage(Config_BackIMG))
+                    Config_BackIMG.Dispose()
                     RestartSettings(True)
                 End If
                 Config_BackDOI.Dispose()
@@ -168,7 +170,9 @@ Partial Public Class config
                     End If
                 End With
                 If Main_BackDOI.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    Registry.SetValue(main.RegSTR + Program + "\Config", "Main_Background", Cypher_BytesfromImage(Bitmap.FromFile(Main_BackDOI.FileName)))
+                    Dim Main_BackIMG As Image = Bitmap.FromFile(Main_BackDOI.FileName)
+                    Registry.SetValue(main.RegSTR + Program + "\Config", "Main_Background", Cypher_BytesfromImage(Main_BackIMG))
+                    Main_BackIMG.Dispose()
                     RestartSettings(True)
                 End If
                 Main_BackDOI.Dispose()
@@ -263,6 +267,7 @@ Partial Public Class config
                     Dim graphics As Graphics = Me.CreateGraphics()
                     Dim rectangle As New Rectangle(0, 0, 469, 174)
                     MyBase.OnPaint(New PaintEventArgs(graphics, rectangle))
+                    graphics.Dispose()
                 End If
             ElseIf sender.Text = "Description" Then
                 Dim Description_ClrDOI As New ColorDialog
@@ -294,7 +299,7 @@ Partial Public Class config
                 ' Deletes go through HKCU with a relative path, while reads use main.RegSTR +
                 ' Program. Both must name the same key, or a reset leaves the stored value in
                 ' place.
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("Icon")
+                CustOptions_DeleteValue("Icon")
                 ' The launcher applies the default icon at once to the main window, the help
                 ' centre and LaunchPadIcon. Other programs restart instead.
                 If Program = "Launcher" Then
@@ -307,7 +312,7 @@ Partial Public Class config
                 End If
             ElseIf sender.Text = "Buttons" Then
                 On Error Resume Next
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("Buttons")
+                CustOptions_DeleteValue("Buttons")
                 ' Reset defaults are set in memory here and not read back from the registry.
                 LButtons_Clr = Color.Gainsboro
                 For Each ctr In Me.Controls
@@ -317,12 +322,12 @@ Partial Public Class config
                 Next
             ElseIf sender.Text = "Config" Then
                 On Error Resume Next
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("Config")
+                CustOptions_DeleteValue("Config")
                 Config_Clr = Color.Silver
                 BackColor = Config_Clr
             ElseIf sender.Text = "Config Back" Then
                 On Error Resume Next
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("Config_Background")
+                CustOptions_DeleteValue("Config_Background")
                 ' The launcher skips the restart for this reset. Other programs restart to apply
                 ' it.
                 If Program <> "Launcher" Then
@@ -330,43 +335,43 @@ Partial Public Class config
                 End If
             ElseIf sender.Text = "Main" Then
                 On Error Resume Next
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("Main")
+                CustOptions_DeleteValue("Main")
                 If Program <> "Launcher" Then
                     RestartSettings(True)
                 End If
             ElseIf sender.Text = "Main Back" Then
                 On Error Resume Next
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("Main_Background")
+                CustOptions_DeleteValue("Main_Background")
                 If Program <> "Launcher" Then
                     RestartSettings(True)
                 End If
             ElseIf sender.Text = "Wall Active" Then
                 On Error Resume Next
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("Wall_Active")
+                CustOptions_DeleteValue("Wall_Active")
                 If Program <> "Launcher" Then
                     RestartSettings(True)
                 End If
             ElseIf sender.Text = "Wall Fade" Then
                 On Error Resume Next
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("Wall_Fade")
+                CustOptions_DeleteValue("Wall_Fade")
                 If Program <> "Launcher" Then
                     RestartSettings(True)
                 End If
             ElseIf sender.Text = "Switch" Then
                 On Error Resume Next
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("Switch")
+                CustOptions_DeleteValue("Switch")
                 If Program <> "Launcher" Then
                     RestartSettings(True)
                 End If
             ElseIf sender.Text = "Switch Text" Then
                 On Error Resume Next
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("SWitch_Text")
+                CustOptions_DeleteValue("SWitch_Text")
                 If Program <> "Launcher" Then
                     RestartSettings(True)
                 End If
             ElseIf sender.Text = "Text" Then
                 On Error Resume Next
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("Text")
+                CustOptions_DeleteValue("Text")
                 Text_Clr = Color.FromArgb(64, 64, 64)
                 For Each ctr In Me.Controls
                     If TypeOf ctr Is CheckBox Then
@@ -375,15 +380,16 @@ Partial Public Class config
                 Next
             ElseIf sender.Text = "Horizontal Line" Then
                 On Error Resume Next
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("HorLine")
+                CustOptions_DeleteValue("HorLine")
                 HorLine_Clr = Color.Gainsboro
                 HorLine_Pen = New Pen(HorLine_Clr, 1)
                 Dim graphics As Graphics = Me.CreateGraphics()
                 Dim rectangle As New Rectangle(0, 0, 469, 174)
                 MyBase.OnPaint(New PaintEventArgs(graphics, rectangle))
+                graphics.Dispose()
             ElseIf sender.Text = "Description" Then
                 On Error Resume Next
-                Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True).DeleteValue("Description")
+                CustOptions_DeleteValue("Description")
                 Description_Clr = Color.DimGray
                 If Me.Controls.ContainsKey("DescriptionLB") Then
                     Me.Controls("DescriptionLB").ForeColor = Description_Clr
@@ -402,43 +408,43 @@ Partial Public Class config
                         ' This reads as (value = Nothing) = False, so only values that are present
                         ' are deleted.
                         If Registry.GetValue(RegCheck_Str, "!Icon", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("!Icon")
+                            CustOptions_DeleteValue("!Icon")
                         End If
                         If Registry.GetValue(RegCheck_Str, "Buttons", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("Buttons")
+                            CustOptions_DeleteValue("Buttons")
                         End If
                         If Registry.GetValue(RegCheck_Str, "Config", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("Config")
+                            CustOptions_DeleteValue("Config")
                         End If
                         If Registry.GetValue(RegCheck_Str, "Config_Background", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("Config_Background")
+                            CustOptions_DeleteValue("Config_Background")
                         End If
                         If Registry.GetValue(RegCheck_Str, "Description", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("Description")
+                            CustOptions_DeleteValue("Description")
                         End If
                         If Registry.GetValue(RegCheck_Str, "HorLine", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("HorLine")
+                            CustOptions_DeleteValue("HorLine")
                         End If
                         If Registry.GetValue(RegCheck_Str, "Main", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("Main")
+                            CustOptions_DeleteValue("Main")
                         End If
                         If Registry.GetValue(RegCheck_Str, "Main_Background", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("Main_Background")
+                            CustOptions_DeleteValue("Main_Background")
                         End If
                         If Registry.GetValue(RegCheck_Str, "Text", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("Text")
+                            CustOptions_DeleteValue("Text")
                         End If
                         If Registry.GetValue(RegCheck_Str, "Wall_Active", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("Wall_Active")
+                            CustOptions_DeleteValue("Wall_Active")
                         End If
                         If Registry.GetValue(RegCheck_Str, "Wall_Fade", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("Wall_Fade")
+                            CustOptions_DeleteValue("Wall_Fade")
                         End If
                         If Registry.GetValue(RegCheck_Str, "Switch", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("Switch")
+                            CustOptions_DeleteValue("Switch")
                         End If
                         If Registry.GetValue(RegCheck_Str, "Switch_Text", Nothing) = Nothing = False Then
-                            Registry.CurrentUser.OpenSubKey(RegDEL_Str, True).DeleteValue("Switch_Text")
+                            CustOptions_DeleteValue("Switch_Text")
                         End If
                     End If
                     ' After confirmation this restart runs even when the version test above skips
@@ -454,6 +460,12 @@ Partial Public Class config
         Exit Sub
 er:
         main.PresetMode_Text("130", 3, Nothing)
+    End Sub
+
+    Private Sub CustOptions_DeleteValue(ByVal Name As String)
+        Using Config_Key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Pelronor\" + Program + "\Config", True)
+            Config_Key.DeleteValue(Name)
+        End Using
     End Sub
 End Class
 End Namespace
