@@ -200,7 +200,7 @@ Ex:     Exit Sub
             .TabIndex = 2
             .Text = "Cancel"
             PackageThemeFRM.Controls.Add(CloseBTN)
-            AddHandler .Click, AddressOf CancelBTN
+            AddHandler PackageThemeFRM.FormClosing, AddressOf CancelBTN
         End With
         ' This call blocks until the dialog closes.
         PackageThemeFRM.ShowDialog()
@@ -258,13 +258,13 @@ Ex:     Exit Sub
         On Error Resume Next
         ' Nothing equals "", so an untouched or cleared name fails. The theme name is required,
         ' while the author only falls back to a default.
-        If Package_Theme = Nothing Then
+        If Package_Theme = Nothing Or Package_Theme = "Insert theme name here." Then
             main.PresetMode_Text("A theme name is required.", 0, Nothing)
             Exit Sub
-        ElseIf Package_Author = Nothing Then
+        ElseIf Package_Author = Nothing Or Package_Author = "Insert author name here." Then
             Package_Author = "Unknown Author"
         End If
-        If Package_Comment = Nothing Then
+        If Package_Comment = Nothing Or Package_Comment = "Insert author comments here." Then
             Package_Comment = "This theme was created for Pelronor " & Program & " v" & (Program_Version.ToString.Remove(3)) & " by " & Package_Author & "."
         End If
         Dim Pelronor_Theme As New PackageTheme, Pelronor_Theme_Table As PackageTheme.Pelronor_Theme_TableRow = Pelronor_Theme.Pelronor_Theme_Table.NewPelronor_Theme_TableRow, SaveFileDlg As SaveFileDialog
@@ -294,7 +294,7 @@ Ex:     Exit Sub
                 .Wall_Active = CType(Registry.GetValue(Prog_Config_RegSTR, "Wall_Active", Color.DimGray.ToArgb), Integer)
                 .Wall_Fade = CType(Registry.GetValue(Prog_Config_RegSTR, "Wall_Fade", Color.DarkGray.ToArgb), Integer)
                 .Switch = CType(Registry.GetValue(Prog_Config_RegSTR, "Switch", Color.WhiteSmoke.ToArgb), Integer)
-                .Switch_Text = CType(Registry.GetValue(Prog_Config_RegSTR, "Wall_Fade", Color.DimGray.ToArgb), Integer)
+                .Switch_Text = CType(Registry.GetValue(Prog_Config_RegSTR, "Switch_Text", Color.DimGray.ToArgb), Integer)
             End If
         End With
         ' The row must be added to its table before WriteXml, or it is not written.
@@ -308,9 +308,15 @@ Ex:     Exit Sub
             ' Cancelling the save dialog still falls through to the reset below, so the entered
             ' details are discarded.
             If .ShowDialog = DialogResult.OK Then
+                Err.Clear()
                 Pelronor_Theme.WriteXml(.FileName)
-                .Dispose()
+                If Err.Number <> 0 Then
+                    main.PresetMode_Text("The theme could not be saved.", 0, Nothing)
+                    .Dispose()
+                    Exit Sub
+                End If
             End If
+            .Dispose()
         End With
         ' Clearing the fields and disposing the controls leaves nothing from this run for the next
         ' one.
@@ -326,7 +332,7 @@ Ex:     Exit Sub
         If e.CloseReason = CloseReason.TaskManagerClosing = True Or e.CloseReason = CloseReason.WindowsShutDown Then
         Else
             With main
-                If Package_Author = Nothing Or (Package_Author = "Enter author name here." And Package_Theme = Nothing) Or (Package_Theme = "Enter theme name here." And Package_Comment = Nothing) Or (Package_Comment = "Enter author comment here") Then
+                If Package_Author = Nothing Or (Package_Author = "Insert author name here." And Package_Theme = Nothing) Or (Package_Theme = "Insert theme name here." And Package_Comment = Nothing) Or (Package_Comment = "Insert author comments here.") Then
                 ElseIf .PresetMode_Text("Are you sure you want to cancel?", 0, Nothing) = DialogResult.OK Then
                     Package_Author = Nothing
                     Package_Theme = Nothing
