@@ -73,6 +73,9 @@ Partial Public Class config
         ElseIf sender.Name.ToString.StartsWith("UC20") And sender.Name.ToString.EndsWith("MI") Then
             ' The item's Tag names the conversion group, which is also copied to both unit lists'
             ' Tag.
+            If Me.Controls("UC20_DefaultNUD").Visible Then
+                Dim BTN As New MenuItem : With BTN : .Name = "UC20_DefaultBTN" : End With : Control_MouseClick(BTN, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+            End If
             Hide_Aux(sender, e) : With CType(Me.Controls("UC20_DefaultNUD"), NumericUpDown) : .Enabled = False : .Visible = False : End With : UC20_ConversionGroupSTR = sender.Tag
             If UC20_ConversionGroupSTR = "Area" Then
                 UC20_DefaultDUD_Des = "Set the default Initial and Conversion units for the Area Conversion Group"
@@ -86,9 +89,6 @@ Partial Public Class config
                 UC20_DefaultDUD_Des = "Set the default Initial and Conversion units for the Volume Conversion Group"
             ElseIf UC20_ConversionGroupSTR = "Den" Then
                 UC20_DefaultDUD_Des = "Set the default density unit."
-            End If
-            If Me.Controls("UC20_DefaultNUD").Visible Then
-                Dim BTN As New MenuItem : With BTN : .Name = "UC20_DefaultBTN" : End With : Control_MouseClick(BTN, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
             End If
             ' The registry stores unit codes, and they are turned back into list labels here.
             ' "sq_" becomes a trailing "²", "deg_" is dropped and the rest upper-cased, and the
@@ -117,7 +117,7 @@ Partial Public Class config
                     ' nearest even integer on a tie. For example, 24 values give 3 slots and 20
                     ' values give 2. A slot missing either unit string is left out. If the key
                     ' does not exist, the error is skipped and the list stays empty.
-                    UC25_Option_ListCB_Des = "Export Quick-Conversion Slot(s)" : .Items.Clear() : .Enabled = True : .Visible = True : .Tag = "QCS" : Dim Total_QCS As Integer = Math.Round(Registry.CurrentUser.OpenSubKey("Software\Pelronor\Unit Converter\Quick_Convert").ValueCount / 8) : For Mc = 1 To Total_QCS : If Not Registry.GetValue(Prog_RegSTR + "\Quick_Convert", "Int_UnitSTR_" & Mc, Nothing) Is Nothing And Not Registry.GetValue(Prog_RegSTR + "\Quick_Convert", "Con_UnitSTR_" & Mc, Nothing) Is Nothing Then
+                    UC25_Option_ListCB_Des = "Export Quick-Conversion Slot(s)" : .Items.Clear() : .Enabled = True : .Visible = True : .Tag = "QCS" : Dim QCS_Key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Pelronor\Unit Converter\Quick_Convert"), Total_QCS As Integer = Math.Round(QCS_Key.ValueCount / 8) : QCS_Key.Close() : For Mc = 1 To Total_QCS : If Not Registry.GetValue(Prog_RegSTR + "\Quick_Convert", "Int_UnitSTR_" & Mc, Nothing) Is Nothing And Not Registry.GetValue(Prog_RegSTR + "\Quick_Convert", "Con_UnitSTR_" & Mc, Nothing) Is Nothing Then
                             .Items.Add(Registry.GetValue(Prog_RegSTR + "\Quick_Convert", "Int_UnitSTR_" & Mc, Nothing) & " to " & Registry.GetValue(Prog_RegSTR + "\Quick_Convert", "Con_UnitSTR_" & Mc, Nothing))
                         End If
                     Next
