@@ -118,7 +118,7 @@ Partial Public Class main
         Registry.SetValue("HKEY_CURRENT_USER\Software\Pelronor\Launcher", "Launcher", CoreSTR + "Launcher.exe")
         ' Creates the Config key if it is missing. An existing key and its values are left as they
         ' are.
-        Registry.CurrentUser.CreateSubKey("Software\Pelronor\Launcher\Config")
+        Registry.CurrentUser.CreateSubKey("Software\Pelronor\Launcher\Config").Close()
         'System-Tray Icon Assignment
         Me.Icon = Cypher_GetIcon(CStr(Registry.GetValue(RegSTR + MiddleLB.Text + "\Config", "!Icon", "Ico5")))
         LaunchPadIcon.Icon = Me.Icon
