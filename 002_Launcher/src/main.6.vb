@@ -25,6 +25,15 @@ Namespace Launcher
                 If Me.InfoPanel.Controls.ContainsKey("Net_InfoLB") Then
                     Me.InfoPanel.Controls.Item("Net_InfoLB").Dispose()
                 End If
+                If Me.InfoPanel.Controls.ContainsKey("ProductPage") Then
+                    Me.InfoPanel.Controls.Item("ProductPage").Dispose()
+                End If
+                If Me.InfoPanel.Controls.ContainsKey("DownloadProduct") Then
+                    Me.InfoPanel.Controls.Item("DownloadProduct").Dispose()
+                End If
+                If Me.InfoPanel.Controls.ContainsKey("InfoLB") Then
+                    Me.InfoPanel.Controls.Item("InfoLB").Dispose()
+                End If
 
                 Me.InfoPanel.BackgroundImage = My.Resources.PanelSmall
 
@@ -300,6 +309,7 @@ Bill:
         End Sub
 
         Protected Friend Sub ClockED_GroupSub(ByVal sender As Object, ByVal e As System.EventArgs)
+            Static GroupRetry As Boolean
             Try
                 With Me.ClockED_GroupMI
                     ' The menu text stands for the stored state: "Group" means 0 and "Ungroup"
@@ -313,9 +323,16 @@ Bill:
                     End If
                 End With
             Catch ex As Exception
-                ' After a failed write, GroupState runs and the toggle is tried again.
+                ' After a failed write, GroupState runs and the toggle is tried once more.
                 GroupState()
-                ClockED_GroupSub(sender, e)
+                If Not GroupRetry Then
+                    GroupRetry = True
+                    Try
+                        ClockED_GroupSub(sender, e)
+                    Finally
+                        GroupRetry = False
+                    End Try
+                End If
             End Try
         End Sub
 
@@ -406,10 +423,10 @@ Bill:
                 Using FontSTRM As Stream = New MemoryStream(My.Resources.Eurosti)
                     PelronorFonts = New Drawing.Text.PrivateFontCollection
                     Dim fontMemoryPointer As IntPtr = Marshal.AllocCoTaskMem(CInt(FontSTRM.Length))
-                    ' The bound is an upper index, so this array is one byte longer than the
-                    ' resource. The read and the copy use the stream length, while
+                    ' The bound is an upper index, so Length - 1 makes this array the same length
+                    ' as the resource. The read and the copy use the stream length, and
                     ' AddFontMemResourceEx is given fontData.Length.
-                    Dim fontData() As Byte = New Byte(My.Resources.Eurosti.Length) {}
+                    Dim fontData() As Byte = New Byte(My.Resources.Eurosti.Length - 1) {}
                     FontSTRM.Read(fontData, 0, CInt(FontSTRM.Length))
                     Marshal.Copy(fontData, 0, fontMemoryPointer, CInt(FontSTRM.Length))
                     Dim dv As UInt32 = CType(0, UInt32)
