@@ -7,6 +7,7 @@ Partial Public Class config
     Protected Friend Sub ShortcutCB_CheckStateChanged(sender As System.Object, e As System.EventArgs)
         ' Any failure in building, saving or deleting the shortcut lands here and reverses the
         ' tick, so the box never stays in a state that was not applied.
+        Static Resetting As Boolean
         On Error GoTo reset
         Dim PGchk = DirectCast(Me.Controls("ShortcutCB"), CheckBox)
         Dim ShortcutPath As String = FileIO.SpecialDirectories.Desktop & "\" & Program & ".lnk"
@@ -25,7 +26,7 @@ Partial Public Class config
             Dim shell = New IWshRuntimeLibrary.WshShell
             Dim link = CType(shell.CreateShortcut(ShortcutPath), IWshRuntimeLibrary.IWshShortcut)
             With link
-                .TargetPath = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher\", Program, "C:\Program Files\Pelronor\" & Program & Program)
+                .TargetPath = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher\", Program, "C:\Program Files\Pelronor\" & Program & "\" & Program & ".exe")
                 .Description = "Pelronor " & Program
                 ' The registry value names the icon file. If it is missing, the name falls back to
                 ' "Ico" plus the number chosen above.
@@ -61,11 +62,14 @@ Partial Public Class config
         End If
         Exit Sub
 reset:
+        If Resetting Then Exit Sub
+        Resetting = True
         If PGchk.Checked Then
             PGchk.Checked = False
         Else
             PGchk.Checked = True
         End If
+        Resetting = False
     End Sub
 
     Protected Friend Sub DemandCB_CheckStateChanged(sender As System.Object, e As System.EventArgs)
