@@ -88,7 +88,7 @@ Partial Public Class main
     End Sub
 
 #Region "NativeMethods"
-    Protected Friend Declare Function HideCaret Lib "user32.dll" (ByVal hWnd As Boolean) As Boolean
+    Protected Friend Declare Function HideCaret Lib "user32.dll" (ByVal hWnd As IntPtr) As Boolean
 
     <DllImport("user32", EntryPoint:="SendMessage")> _
     Public Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal msg As UInteger, ByVal wParam As UInteger, ByVal lParam As UInteger) As UInteger
