@@ -10,7 +10,7 @@ Namespace API
     Public Structure ProfileData
         Property ProfileName As String
             Set(value As String)
-                If Not System.Text.RegularExpressions.Regex.IsMatch(value, "/s*") _
+                If Not System.Text.RegularExpressions.Regex.IsMatch(value, "^\s*$") _
                     AndAlso Not String.IsNullOrEmpty(value) Then
                     _ProfileName = value
                     RawProfile = ProfileFunctions.RenameProfile(_ProfileName, RawProfile)
