@@ -176,9 +176,10 @@ Partial Public Class main
                 CypherAssembly = Assembly.LoadFrom(CoreSTR & "\Cypher.dll")
                 CypherType = CypherAssembly.GetType("Cypher.Pelronor.Controls.Hover_Label")
                 QA_ProfLB = CypherType.InvokeMember("New()", BindingFlags.CreateInstance, Type.DefaultBinder, "", New Object() {})
-                For Each obj In newObject
+                Dim holders As System.Collections.IList = CType(newObject, System.Collections.IList)
+                For i As Integer = 0 To holders.Count - 1
                     Try
-                        newObject = CypherType.InvokeMember("New()", BindingFlags.CreateInstance, Type.DefaultBinder, "", New Object() {})
+                        holders(i) = CypherType.InvokeMember("New()", BindingFlags.CreateInstance, Type.DefaultBinder, "", New Object() {})
                     Catch ex As Exception
                         Console.WriteLine(ex.ToString)
                     End Try
