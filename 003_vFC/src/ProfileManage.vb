@@ -76,6 +76,7 @@ Public Class ProfileManage
                             ' profile.
                             LoadProfileList()
                             If PM_ViewList.Items.Count > setIndex Then
+                                PM_VL_Selected = PM_ViewList.Items(setIndex)
                                 If Not PM_VL_Selected Is Nothing Then
                                     PM_VL_Selected.Selected = True
                                     PM_VL_Selected.Focused = True
@@ -710,10 +711,10 @@ Public Class ProfileManage
 
 
     Private Sub PM_ViewList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        ' Every key press is suppressed here, not only Enter.
-        e.SuppressKeyPress = True
+        ' Only Enter is suppressed here; other keys keep their default list handling.
         Select Case e.KeyCode
             Case Keys.Enter
+                e.SuppressKeyPress = True
                 ' Enter loads a profile only when exactly one row is selected.
                 If PM_ViewList.SelectedItems.Count = 1 Then
                     PM_LoadProfile()
