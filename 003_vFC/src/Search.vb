@@ -94,6 +94,7 @@ Public Class Search : Inherits ContainerControl
             .Location = New Point(165, 1)
             .Size = New Size(22, 17)
             .TabStop = False
+            AddHandler .MouseHover, AddressOf magn_MouseHover
             AddHandler .MouseLeave, AddressOf magn_MouseLeave
             AddHandler .MouseDown, AddressOf magn_MouseDown
             AddHandler .MouseUp, AddressOf magn_MouseUp
@@ -109,9 +110,11 @@ Public Class Search : Inherits ContainerControl
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         ' The outline is 17 * 11 = 187 wide, which is where magn ends: 165 + 22.
-        e.Graphics.DrawRectangle(New Pen(New SolidBrush(srchClr), 1.5),
-                                 New Rectangle(New Point(0, 0),
-                                    New Size(17 * 11, 18)))
+        Using outlineBrush As New SolidBrush(srchClr), outlinePen As New Pen(outlineBrush, 1.5)
+            e.Graphics.DrawRectangle(outlinePen,
+                                     New Rectangle(New Point(0, 0),
+                                        New Size(17 * 11, 18)))
+        End Using
         MyBase.OnPaint(e)
     End Sub
 
