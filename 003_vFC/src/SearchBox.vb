@@ -12,6 +12,7 @@ Public Class SearchBox : Inherits System.Windows.Forms.TextBox
             Return _Watermark
         End Get
         Set(ByVal value As String)
+            If String.IsNullOrEmpty(Me.Text) OrElse Me.Text = _Watermark Then Me.Text = value
             _Watermark = value
         End Set
     End Property
@@ -51,7 +52,18 @@ Public Class SearchBox : Inherits System.Windows.Forms.TextBox
         MyBase.OnPaint(e)
         ' This 172x17 outline at (1,1) lies inside the 173x18 clipping region set in the
         ' constructor.
-        e.Graphics.DrawRectangle(New Pen(Color.DimGray, 2), New Rectangle(New Point(1, 1),
-                                                                          New Size(172, 17)))
+        Using outlinePen As New Pen(Color.DimGray, 2)
+            e.Graphics.DrawRectangle(outlinePen, New Rectangle(New Point(1, 1),
+                                                               New Size(172, 17)))
+        End Using
+    End Sub
+
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        MyBase.WndProc(m)
+        If m.Msg = &HF Then
+            Using g As Graphics = Me.CreateGraphics()
+                OnPaint(New PaintEventArgs(g, Me.ClientRectangle))
+            End Using
+        End If
     End Sub
 End Class
