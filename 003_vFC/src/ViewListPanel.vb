@@ -59,7 +59,9 @@ Public Class ViewListPanel : Inherits System.Windows.Forms.Panel
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         Try
             ' Subtracting 1 keeps the right and bottom edges inside the client area.
-            e.Graphics.DrawRectangle(New Pen(Me.BorderColor, 1.5), New Rectangle(New Point(0, 0), New Size(Me.ClientSize.Width - 1, Me.ClientSize.Height - 1)))
+            Using bPen As New Pen(Me.BorderColor, 1.5)
+                e.Graphics.DrawRectangle(bPen, New Rectangle(New Point(0, 0), New Size(Me.ClientSize.Width - 1, Me.ClientSize.Height - 1)))
+            End Using
         Catch
         End Try
         MyBase.OnPaint(e)
