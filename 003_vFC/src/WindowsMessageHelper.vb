@@ -76,5 +76,6 @@ Public Class WindowsMessageHelper
         f = RegisterWindowMessage("Form1.f")
         arg_la = RegisterWindowMessage("main.arg_la")
         arg_hc = RegisterWindowMessage("main.arg_ha")
+        arg_co = RegisterWindowMessage("main.arg_co")
     End Sub
 End Class
