@@ -555,29 +555,29 @@ Partial Public Class main
         Dim string1 As String = Nothing
         Dim string2 As String = Nothing
 
-        string1 = CStr(question1.Index)
-        string1 &= CStr(question1.Type)
-        string1 &= CStr(question1.Follows)
-        string1 &= CStr(question1.FollowedBy)
-        string1 &= question1.Question
-        string1 &= question1.Answer
-        string1 &= question1.AcceptableAnswers
-        string1 &= CStr(question1.CaseSensitive)
-        string1 &= CStr(question1.Enabled)
-        string1 &= question1.ImageSource
-        string1 &= question1.ImageType
+        string1 = Len(CStr(question1.Index)) & ":" & CStr(question1.Index)
+        string1 &= Len(CStr(question1.Type)) & ":" & CStr(question1.Type)
+        string1 &= Len(CStr(question1.Follows)) & ":" & CStr(question1.Follows)
+        string1 &= Len(CStr(question1.FollowedBy)) & ":" & CStr(question1.FollowedBy)
+        string1 &= Len(question1.Question) & ":" & question1.Question
+        string1 &= Len(question1.Answer) & ":" & question1.Answer
+        string1 &= Len(question1.AcceptableAnswers) & ":" & question1.AcceptableAnswers
+        string1 &= Len(CStr(question1.CaseSensitive)) & ":" & CStr(question1.CaseSensitive)
+        string1 &= Len(CStr(question1.Enabled)) & ":" & CStr(question1.Enabled)
+        string1 &= Len(question1.ImageSource) & ":" & question1.ImageSource
+        string1 &= Len(question1.ImageType) & ":" & question1.ImageType
 
-        string2 = CStr(question2.Index)
-        string2 &= CStr(question2.Type)
-        string2 &= CStr(question2.Follows)
-        string2 &= CStr(question2.FollowedBy)
-        string2 &= question2.Question
-        string2 &= question2.Answer
-        string2 &= question2.AcceptableAnswers
-        string2 &= CStr(question2.CaseSensitive)
-        string2 &= CStr(question2.Enabled)
-        string2 &= question2.ImageSource
-        string2 &= question2.ImageType
+        string2 = Len(CStr(question2.Index)) & ":" & CStr(question2.Index)
+        string2 &= Len(CStr(question2.Type)) & ":" & CStr(question2.Type)
+        string2 &= Len(CStr(question2.Follows)) & ":" & CStr(question2.Follows)
+        string2 &= Len(CStr(question2.FollowedBy)) & ":" & CStr(question2.FollowedBy)
+        string2 &= Len(question2.Question) & ":" & question2.Question
+        string2 &= Len(question2.Answer) & ":" & question2.Answer
+        string2 &= Len(question2.AcceptableAnswers) & ":" & question2.AcceptableAnswers
+        string2 &= Len(CStr(question2.CaseSensitive)) & ":" & CStr(question2.CaseSensitive)
+        string2 &= Len(CStr(question2.Enabled)) & ":" & CStr(question2.Enabled)
+        string2 &= Len(question2.ImageSource) & ":" & question2.ImageSource
+        string2 &= Len(question2.ImageType) & ":" & question2.ImageType
 
         Dim Result As Boolean = String.Equals(string1, string2)
 
