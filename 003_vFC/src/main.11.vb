@@ -129,24 +129,25 @@ Partial Public Class main
                     .Location = New Point(ViewPanel.Width, 0)
                     .Size = New Drawing.Size(ClientSize.Width - ViewPanel.Width, ClientSize.Height)
                     .Visible = False : .Enabled = False
-                    AddHandler .Paint, AddressOf STPanel_Paint : Me.Controls.Add(STPanel)
+                    RemoveHandler .Paint, AddressOf STPanel_Paint : AddHandler .Paint, AddressOf STPanel_Paint : Me.Controls.Add(STPanel)
                 End With
 
                 With MI_STCase
                     .Checked = ST_CaseBL
                     .Name = "ST_Search_Case"
                     .Text = "Case Sensitve"
-                    AddHandler .Click, AddressOf Control_Click
+                    RemoveHandler .Click, AddressOf Control_Click : AddHandler .Click, AddressOf Control_Click
                 End With
                 With MI_STExact
                     .Checked = ST_ExacBL
                     .Name = "ST_Search_Exac"
                     .Text = "Exact Spelling"
-                    AddHandler .Click, AddressOf Control_Click
+                    RemoveHandler .Click, AddressOf Control_Click : AddHandler .Click, AddressOf Control_Click
                 End With
 
                 With ST_SearCM
                     With .MenuItems
+                        .Clear()
                         .AddRange(New MenuItem() _
                         {
                         New MenuItem With {.Text = "Search Options", _
@@ -155,7 +156,7 @@ Partial Public Class main
                          MI_STCase, _
                          MI_STExact
                         })
-                    End With : AddHandler .Popup, AddressOf Control_Popup
+                    End With : RemoveHandler .Popup, AddressOf Control_Popup : AddHandler .Popup, AddressOf Control_Popup
                 End With
 
                 With ST_SearSB
@@ -168,6 +169,7 @@ Partial Public Class main
                     Else .Location = New Point(ClientSize.Width - 248, 5)
                     ' The search options menu opens from the magnifier, not from the text box.
                     .Height = 19 : .Width = 188 : .magn.ContextMenu = ST_SearCM
+                    RemoveHandler .srch.KeyUp, AddressOf Control_KeyUp : RemoveHandler .magn.MouseClick, AddressOf Control_MouseClick
                     AddHandler .srch.KeyUp, AddressOf Control_KeyUp : AddHandler .magn.MouseClick, AddressOf Control_MouseClick
                 End With
 
@@ -290,7 +292,7 @@ Partial Public Class main
                     .Anchor = AnchorStyles.Right Or AnchorStyles.Top
                     .AutoSize = False
                     .BackColor = Color.Transparent
-                    .Location = New Point(VPQA_Edit.ClientRectangle.Right - 26, 5)
+                    .Location = New Point(VPST_Edit.ClientRectangle.Right - 26, 5)
                     .Size = New Drawing.Size(21, 21)
                     .Tag = "_fs_gene"
                     ' "norm" + Tag gives "norm_fs_gene", the same image ST_Gene sets when False.
