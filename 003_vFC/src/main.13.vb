@@ -230,7 +230,7 @@ Partial Public Class main
                     With TestSlot.Root
                         .Add(<Stat comp="0" fdat=<%= TS_DateST %>>
                                  <time otim="0" aver="0"></time>
-                                 <scor best="0" wors="0" aver="0" tota="0"></scor>
+                                 <scor best="-1" wors="-1" aver="0" tota="0"></scor>
                              </Stat>)
                     End With
                 End If
