@@ -299,6 +299,7 @@ Partial Public Class main
 					FS_Panel_Highlight()
 					FS_GetGen(False)
 				Else
+					FS_ViewList.Items.Clear()
 					Console.WriteLine("Unable to load Full Stats")
 				End If
 			End If
