@@ -355,17 +355,15 @@ Partial Public Class main
             If sender Is IE_NameTX Or sender Is IE_AuthTX Or sender Is IE_CateTX Or sender Is IE_DescTX Then
                 With CType(sender, TextBox)
                     If sender Is IE_NameTX Then
-                        ' Regex.IsMatch treats the default as a pattern matched anywhere in the
-                        ' text, not as an equality test, so any text that contains the default is
-                        ' cleared too, and special regex characters in a default change what
-                        ' matches.
-                        If Regex.IsMatch(.Text, IE_NameTX_Def) = True Then .Text = Nothing
+                        ' The whole text is compared with the default, so only a box that still
+                        ' shows exactly its default is cleared.
+                        If .Text = IE_NameTX_Def Then .Text = Nothing
                     ElseIf sender Is IE_AuthTX Then
-                        If Regex.IsMatch(.Text, IE_AuthTX_Def) = True Then .Text = Nothing
+                        If .Text = IE_AuthTX_Def Then .Text = Nothing
                     ElseIf sender Is IE_CateTX Then
-                        If Regex.IsMatch(.Text, IE_CateTX_Def) = True Then .Text = Nothing
+                        If .Text = IE_CateTX_Def Then .Text = Nothing
                     ElseIf sender Is IE_DescTX Then
-                        If Regex.IsMatch(.Text, IE_DescTX_Def) = True Then .Text = Nothing
+                        If .Text = IE_DescTX_Def Then .Text = Nothing
                     End If
                 End With
             End If
