@@ -493,6 +493,8 @@ TS_EXT:
                     TS_OverST.Reset()
                     TS_OverST.Stop()
                     TS_ResetUI()
+                Else
+                    TS_AnswTX.Enabled = True
                 End If
             End If
         Catch ex As Exception
