@@ -189,6 +189,8 @@ Partial Public Class main
                             ' 58 characters in all.
                             If ST_ViewList.SelectedItems.Item(0).SubItems.Item(2).Text.Count > QMaxLen Then
                                 ST_qQueLB.Text = ST_ViewList.SelectedItems.Item(0).SubItems.Item(2).Text.Substring(0, QMaxLen) & "..."
+                            Else
+                                ST_qQueLB.Text = ST_ViewList.SelectedItems.Item(0).SubItems.Item(2).Text
                             End If
                             StInterval = Convert.ToInt32(ST_ViewList.SelectedItems.Item(0).SubItems.Item(1).Text) - 1
 
