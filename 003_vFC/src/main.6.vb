@@ -71,19 +71,19 @@ Partial Public Class main
                                 If TestSlot.Root.Element("Ques").Elements.Count >= (index + 1) And Not index = -1 Then
                                     Select Case ctrl.Name
                                         Case "Ques"
-                                            If Not TestSlot.Root.Element("Ques").Elements.ToList()(index).Element("ques").Value.ToString Is Nothing Then
+                                            If Not String.IsNullOrEmpty(TestSlot.Root.Element("Ques").Elements.ToList()(index).Element("ques").Value.ToString) Then
                                                 ctrl.Text = TestSlot.Root.Element("Ques").Elements.ToList()(index).Element("ques").Value.ToString
                                             Else
                                                 GoTo WritePlaceholders
                                             End If
                                         Case "Answ"
-                                            If Not TestSlot.Root.Element("Ques").Elements.ToList()(index).Element("answ").Value.ToString Is Nothing Then
+                                            If Not String.IsNullOrEmpty(TestSlot.Root.Element("Ques").Elements.ToList()(index).Element("answ").Value.ToString) Then
                                                 ctrl.Text = TestSlot.Root.Element("Ques").Elements.ToList()(index).Element("answ").Value.ToString
                                             Else
                                                 GoTo WritePlaceholders
                                             End If
                                         Case "AcAn"
-                                            If Not TestSlot.Root.Element("Ques").Elements.ToList()(index).Element("acan").Value.ToString Is Nothing Then
+                                            If Not String.IsNullOrEmpty(TestSlot.Root.Element("Ques").Elements.ToList()(index).Element("acan").Value.ToString) Then
                                                 ctrl.Text = TestSlot.Root.Element("Ques").Elements.ToList()(index).Element("acan").Value.ToString
                                             Else
                                                 GoTo WritePlaceholders
@@ -293,7 +293,7 @@ WritePlaceholders:
     Private Sub loadQType_IMG(ByVal Index As Integer)
         Try
             If Not TestSlot Is Nothing Then
-                If Not Index = -1 And TestSlot.Root.Element("Ques").Elements.Count >= Index Then
+                If Not Index = -1 And TestSlot.Root.Element("Ques").Elements.Count > Index Then
                     With TestSlot.Root.Element("Ques").Elements.ToList()(Index)
                         ' The picture button is shown only for question types "1" and "3".
                         If .Attribute("type").Value.ToString = "1" Or .Attribute("type").Value.ToString = "3" Then
