@@ -36,12 +36,12 @@ Partial Public Class main
         If CoreSTR Is Nothing Then
             ' This default applies when the value is missing under the key. Paths must end with a
             ' backslash because file names are appended by plain concatenation.
-            CoreSTR = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "CoreSTR", "C:\Program Files\Pelronor\Launcher\").ToString
+            CoreSTR = Convert.ToString(Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "CoreSTR", "C:\Program Files\Pelronor\Launcher\"))
         End If
 
         '-- Get InstallSTR if not assigned
         If InstallSTR Is Nothing Then
-            InstallSTR = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "InstallSTR", "C:\Program Files\Pelronor\").ToString
+            InstallSTR = Convert.ToString(Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "InstallSTR", "C:\Program Files\Pelronor\"))
         End If
 
         Try
@@ -734,15 +734,15 @@ Partial Public Class main
     Private Sub QaFollowSelectionEngage()
 
 
-        ' Acts only with exactly one row selected. Otherwise the mode flag is True but no indices
-        ' are captured.
+        ' Acts only with exactly one row selected. Otherwise the mode flag is True and only the
+        ' current indices are saved.
+        PreviousSelectedIndices = {SelectedIndex, ModifiedIndex}
         If Not QA_ViewList Is Nothing AndAlso QA_ViewList.SelectedItems.Count = 1 Then
 
             ' Get ViewlistItem
             Dim queryFollows As ListViewItem = QA_ViewList.SelectedItems(0)
 
             '-- Get soon-to-be followint question's index
-            PreviousSelectedIndices = {SelectedIndex, ModifiedIndex}
             QaFollowsQuestionIndex = CInt(queryFollows.SubItems(1).Text) - 1
 
             If Not CurrentQuestionDetails.Index = -1 Then
