@@ -260,7 +260,7 @@ Partial Public Class main
     End Function
 
     Protected Friend Function GetTestFont() As TestSetFontSize
-        Dim strTheGetFST As String = CStr(Registry.GetValue(vFcRegistryConfig, "TS_Font", "medium")).ToLower
+        Dim strTheGetFST As String = LCase(CStr(Registry.GetValue(vFcRegistryConfig, "TS_Font", "medium")))
         Dim theWMPFontSetting = TestSetFontSize.Medium
         If Not String.IsNullOrEmpty(strTheGetFST) Then
 
@@ -492,7 +492,7 @@ Partial Public Class main
             ' Launcher is started only when it is not already running, and a failed check counts
             ' as not running.
             If Not ProcessRunning("Launcher") Then
-                Process.Start(CoreSTR + "Launcher.exe")
+                Process.Start(IO.Path.Combine(CoreSTR, "Launcher.exe"))
             End If
         Catch ex As Exception
             Console.WriteLine(ex.ToString)
