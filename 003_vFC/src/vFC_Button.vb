@@ -46,8 +46,8 @@ Public Class vFC_Button : Inherits Label
     End Property
 
     ''' <summary>
-    ''' OnMouseUp reads indices 0 and 3, so an array of at least four images must be set before the
-    ''' first left click.
+    ''' OnMouseUp reads indices 0 and 3 when an array is set, so a set array must hold at least four
+    ''' images.
     ''' </summary>
     Public ReadOnly Property GetFadeImages(ByVal index) As Image
         Get
@@ -125,7 +125,7 @@ Public Class vFC_Button : Inherits Label
     End Sub
 
     Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
-        If e.Button = Windows.Forms.MouseButtons.Left Then
+        If e.Button = Windows.Forms.MouseButtons.Left AndAlso fadeImage IsNot Nothing Then
             ' Fade shows frame 0 after a click; otherwise frame 3 stays. The timer is not
             ' restarted.
             If Fade Then
@@ -135,6 +135,11 @@ Public Class vFC_Button : Inherits Label
             End If
         End If
         MyBase.OnMouseUp(e)
+    End Sub
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then fadeTimer.Dispose()
+        MyBase.Dispose(disposing)
     End Sub
 
     Public Sub Start_FadeIn()
