@@ -24,6 +24,7 @@ Public Class vFC_Pulse : Inherits Control
             Background = value
             ' BackgroundColor must be set before the first paint, because drawBrush stays Nothing
             ' until then and OnPaint fills with it.
+            If drawBrush IsNot Nothing Then drawBrush.Dispose()
             drawBrush = New SolidBrush(Background)
             Me.Refresh()
         End Set
