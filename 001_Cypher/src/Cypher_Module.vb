@@ -54,7 +54,7 @@ Public Module Cypher_Module
                 Else
                     MyBase.WndProc(m)
                 End If
-            Catch ex As Exception
+            Catch ex As Exception When m.Msg = WM_SETCURSOR
                 Console.WriteLine(ex.ToString)
                 MyBase.WndProc(m)
             End Try
@@ -81,7 +81,7 @@ Public Module Cypher_Module
                 Else
                     MyBase.WndProc(m)
                 End If
-            Catch ex As Exception
+            Catch ex As Exception When m.Msg = WM_SETCURSOR AndAlso ShowLink
                 Console.WriteLine(ex.ToString)
                 MyBase.WndProc(m)
             End Try

@@ -289,7 +289,7 @@ L0:
                 Else
                     MyBase.WndProc(m)
                 End If
-            Catch ex As Exception
+            Catch ex As Exception When m.Msg = WM_SETCURSOR AndAlso ShowLNK
                 Console.WriteLine(ex.ToString)
                 MyBase.WndProc(m)
             End Try
@@ -312,7 +312,7 @@ L0:
                 Else
                     MyBase.WndProc(m)
                 End If
-            Catch ex As Exception
+            Catch ex As Exception When m.Msg = WM_SETCURSOR
                 Console.WriteLine(ex.ToString)
                 MyBase.WndProc(m)
             End Try
@@ -331,7 +331,7 @@ L0:
                 Else
                     MyBase.WndProc(m)
                 End If
-            Catch ex As Exception
+            Catch ex As Exception When m.Msg = WM_SETCURSOR
                 Console.WriteLine(ex.ToString)
                 MyBase.WndProc(m)
             End Try

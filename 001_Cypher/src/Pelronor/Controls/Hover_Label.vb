@@ -40,7 +40,7 @@ Public Class Hover_Label
             Else
                 MyBase.WndProc(m)
             End If
-        Catch ex As Exception
+        Catch ex As Exception When m.Msg = WM_SETCURSOR AndAlso ShowLNK
             Console.WriteLine(ex.ToString())
             MyBase.WndProc(m)
         End Try
