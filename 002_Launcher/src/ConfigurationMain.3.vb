@@ -102,6 +102,7 @@ Partial Public Class ConfigurationMain
                     End If
                     ' The pen must exist before Refresh, because Paint draws with it. A missing
                     ' pen makes DrawLine throw inside Paint, and that is only logged.
+                    If Not HorLine_Pen Is Nothing Then HorLine_Pen.Dispose()
                     HorLine_Pen = New Pen(HorLine_Clr, 1) : Refresh()
 
                     If IsNothing(GetValue(Prog_Config_RegSTR, "Description", Nothing)) Then
@@ -251,8 +252,11 @@ Partial Public Class ConfigurationMain
             Try
                 ' The value is deleted only when it exists, so unchecking without an entry does
                 ' nothing.
-                If (GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Run", Program, Nothing) = Nothing) = False _
-                Then CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True).DeleteValue(Program)
+                If (GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Run", Program, Nothing) = Nothing) = False Then
+                    Using RunKey As RegistryKey = CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
+                        RunKey.DeleteValue(Program)
+                    End Using
+                End If
             Catch ex As Exception : End Try
         End If
     End Sub
@@ -261,6 +265,7 @@ Partial Public Class ConfigurationMain
     Protected Friend Sub ShortcutCB_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Any failure flips the box back to its previous state. Setting Checked raises
         ' CheckStateChanged again on that box.
+        Static Resetting As Boolean
         On Error GoTo ShortcutError
         Dim ShortcutCB As CheckBox = Me.Controls("ShortcutCB"), ProgramShortcut As String = FileIO.SpecialDirectories.Desktop & "\" & Program & ".lnk", iconIDX As Integer = 1
 
@@ -279,7 +284,7 @@ Partial Public Class ConfigurationMain
             With Shortcut
                 ' The target comes from a value named after the program under the launcher key,
                 ' with a fixed path as the fallback.
-                .TargetPath = GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher\", Program, "C:\Program Files\Pelronor\" & Program & Program)
+                .TargetPath = GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher\", Program, "C:\Program Files\Pelronor\" & Program & "\" & Program & ".exe")
                 .Description = "Pelronor " & Program
                 ' This gives e.g. CoreSTR & "Resources\Ico3.ico" when no !Icon value is saved.
                 .IconLocation = main.CoreSTR & "Resources\" & GetValue(main.RegSTR & Program & "\Config", "!Icon", "Ico" & iconIDX) & ".ico"
@@ -314,10 +319,13 @@ Partial Public Class ConfigurationMain
         Exit Sub
 
 ShortcutError:
+        If Resetting Then Exit Sub
+        Resetting = True
         If ShortcutCB.Checked = True Then
             ShortcutCB.Checked = False
         Else : ShortcutCB.Checked = True
         End If
+        Resetting = False
     End Sub
 
     'for Launcher.vb

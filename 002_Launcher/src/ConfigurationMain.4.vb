@@ -162,7 +162,7 @@ Partial Public Class ConfigurationMain
                         If Directory.Exists(StartDir) = True Then
                             .InitialDirectory = StartDir
                         Else
-                            .InitialDirectory = 0
+                            .InitialDirectory = String.Empty
                         End If
                     End With
 
@@ -227,7 +227,7 @@ Partial Public Class ConfigurationMain
                         If Directory.Exists(StartDir) = True Then
                             .InitialDirectory = StartDir
                         Else
-                            .InitialDirectory = 0
+                            .InitialDirectory = String.Empty
                         End If
                     End With
 
@@ -462,7 +462,7 @@ Partial Public Class ConfigurationMain
                 On Error Resume Next
                 ' DeleteValue without a second argument throws when the value is missing, so the
                 ' value is checked for first.
-                If Not Information.IsNothing(Registry.GetValue(Prog_Config_RegSTR, "Buttons", Nothing)) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Buttons")
+                CustOptions_DeleteValue("Buttons")
 
                 If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                     Select Case Program.ToLower
@@ -486,7 +486,7 @@ Partial Public Class ConfigurationMain
 
             ElseIf sender.text = "Config" Then
                 On Error Resume Next
-                If Not Information.IsNothing(Registry.GetValue(Prog_Config_RegSTR, "Config", Nothing)) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Config")
+                CustOptions_DeleteValue("Config")
 
                 If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                     Select Case Program.ToLower
@@ -502,7 +502,7 @@ Partial Public Class ConfigurationMain
 
             ElseIf sender.Text = "Config Back" Then
                 On Error Resume Next
-                If Not Information.IsNothing(Registry.GetValue(Prog_Config_RegSTR, "Config_Background", Nothing)) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Config_Background")
+                CustOptions_DeleteValue("Config_Background")
                 ' The current background is released before a default is assigned or the window
                 ' restarts.
                 If Not Me.BackgroundImage Is Nothing Then Me.BackgroundImage.Dispose() : Me.BackgroundImage = Nothing
@@ -520,7 +520,7 @@ Partial Public Class ConfigurationMain
             ElseIf sender.Text = "Main" Then
                 ' This branch has no Resume Next. If the Config key is missing, OpenSubKey returns
                 ' Nothing and the call fails into DebugSub.
-                If Not Information.IsNothing(Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", False).GetValue("Main")) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Main")
+                CustOptions_DeleteValue("Main")
 
                 If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                     Pelronor.Communication.PelronorMessaging.PelronorSendMessage(Pelronor.Communication.PelronorMessaging.AppList.WallpaperSwitcher, 1300, "ws0a03")
@@ -529,7 +529,7 @@ Partial Public Class ConfigurationMain
                 End If
 
             ElseIf sender.Text = "Main Back" Then
-                If Not Information.IsNothing(Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", False).GetValue("Main_Background")) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Main_Background")
+                CustOptions_DeleteValue("Main_Background")
 
                 If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                     Pelronor.Communication.PelronorMessaging.PelronorSendMessage(Pelronor.Communication.PelronorMessaging.AppList.WallpaperSwitcher, 1300, "ws0a03")
@@ -539,7 +539,7 @@ Partial Public Class ConfigurationMain
 
             ElseIf sender.Text = "Wall Active" Then
                 On Error Resume Next
-                If Not Information.IsNothing(Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", False).GetValue("Wall_Active")) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Wall_Active")
+                CustOptions_DeleteValue("Wall_Active")
 
                 If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                     Pelronor.Communication.PelronorMessaging.PelronorSendMessage(Pelronor.Communication.PelronorMessaging.AppList.WallpaperSwitcher, 1300, "ws0a03")
@@ -549,7 +549,7 @@ Partial Public Class ConfigurationMain
 
             ElseIf sender.Text = "Wall Fade" Then
                 On Error Resume Next
-                If Not Information.IsNothing(Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", False).GetValue("Wall_Fade")) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Wall_Fade")
+                CustOptions_DeleteValue("Wall_Fade")
 
                 If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                     Pelronor.Communication.PelronorMessaging.PelronorSendMessage(Pelronor.Communication.PelronorMessaging.AppList.WallpaperSwitcher, 1300, "ws0a03")
@@ -558,7 +558,7 @@ Partial Public Class ConfigurationMain
                 End If
 
             ElseIf sender.Text = "Switch" Then
-                If Not Information.IsNothing(Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", False).GetValue("Switch")) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Switch")
+                CustOptions_DeleteValue("Switch")
 
                 If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                     Pelronor.Communication.PelronorMessaging.PelronorSendMessage(Pelronor.Communication.PelronorMessaging.AppList.WallpaperSwitcher, 1300, "ws0a03")
@@ -567,7 +567,7 @@ Partial Public Class ConfigurationMain
                 End If
 
             ElseIf sender.Text = "Switch Text" Then
-                If Not Information.IsNothing(Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", False).GetValue("Switch_Text")) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Switch_Text")
+                CustOptions_DeleteValue("Switch_Text")
 
                 If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                     Pelronor.Communication.PelronorMessaging.PelronorSendMessage(Pelronor.Communication.PelronorMessaging.AppList.WallpaperSwitcher, 1300, "ws0a03")
@@ -576,7 +576,7 @@ Partial Public Class ConfigurationMain
                 End If
 
             ElseIf sender.Text = "Text" Then
-                If Not Information.IsNothing(Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", False).GetValue("Text")) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Text")
+                CustOptions_DeleteValue("Text")
 
                 If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                     Select Case Program.ToLower
@@ -593,7 +593,7 @@ Partial Public Class ConfigurationMain
                 Next
 
             ElseIf sender.Text = "Horizontal Line" Then
-                If Not Information.IsNothing(Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", False).GetValue("HorLine")) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("HorLine")
+                CustOptions_DeleteValue("HorLine")
 
                 If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                     Select Case Program.ToLower
@@ -604,6 +604,7 @@ Partial Public Class ConfigurationMain
                     Me.HorLine_Clr = Color.Gainsboro
                 End If
 
+                If Not Me.HorLine_Pen Is Nothing Then Me.HorLine_Pen.Dispose()
                 Me.HorLine_Pen = New Pen(HorLine_Clr, 1)
 
                 Using Gfx As Graphics = Me.CreateGraphics
@@ -611,7 +612,7 @@ Partial Public Class ConfigurationMain
                 End Using
 
             ElseIf sender.Text = "Description" Then
-                If Not Information.IsNothing(Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", False).GetValue("Description")) Then Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True).DeleteValue("Description")
+                CustOptions_DeleteValue("Description")
 
                 If Program = "Wallpaper Switcher" AndAlso ProgramVersion >= 1300 Then
                     Select Case Program.ToLower
@@ -675,6 +676,7 @@ Partial Public Class ConfigurationMain
                             End If
 
                         End With
+                        ProgSub.Close()
                     End If
 
                 End If
@@ -689,6 +691,12 @@ Partial Public Class ConfigurationMain
 DebugSub:
         ' All errors reported by this sub end here with the message "130".
         main.PresetMode_Text("130", 3, Nothing)
+    End Sub
+
+    Private Sub CustOptions_DeleteValue(ByVal Name As String)
+        Using Config_Key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Pelronor\" & Program & "\Config", True)
+            If Not Information.IsNothing(Config_Key.GetValue(Name)) Then Config_Key.DeleteValue(Name)
+        End Using
     End Sub
 
 End Class

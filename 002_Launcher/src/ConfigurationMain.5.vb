@@ -326,22 +326,22 @@ Err_Handler:
 #Region " Package Theme Button - Take Next Action "
 
     Protected friend Sub ProceedBTN()
-        ' A failing step is skipped and the rest still run, so the fields are cleared and the
-        ' window closes even if writing the file fails.
+        ' A failing step is skipped and the rest still run. Only a failed write of the file is
+        ' reported, and then the window stays open.
         On Error Resume Next
 
         ' Comparing a String with Nothing is true for both Nothing and empty text, so a cleared
         ' box counts as missing.
-        If (Package_Theme = Nothing) Then
+        If (Package_Theme = Nothing Or Package_Theme = "Insert theme name here.") Then
             ' Returns before Reset_Package and Close, so the window stays open with what was
             ' typed.
             main.PresetMode_Text("A theme name is required.", 0, Nothing)
             Exit Sub
-        ElseIf (Package_Author = Nothing) Then
+        ElseIf (Package_Author = Nothing Or Package_Author = "Insert author name here.") Then
             Package_Author = "Unknown Author"
         End If
 
-        If (Package_Comment = Nothing) Then
+        If (Package_Comment = Nothing Or Package_Comment = "Insert author comments here.") Then
             Package_Comment = "This theme was created for Pelronor " + Program + " v" + Program_Version.ToString.Remove(3) + " by " + Package_Author + "."
         End If
 
@@ -383,9 +383,15 @@ Err_Handler:
             ' Only OK writes the file. Cancelling the save dialog still clears the fields and
             ' closes the package window.
             If (SaveThemeFD.ShowDialog() = Windows.Forms.DialogResult.OK) Then
+                Err.Clear()
                 .WriteXml(SaveThemeFD.FileName)
-                SaveThemeFD.Dispose()
+                If Err.Number <> 0 Then
+                    main.PresetMode_Text("The theme could not be saved.", 0, Nothing)
+                    SaveThemeFD.Dispose()
+                    Exit Sub
+                End If
             End If
+            SaveThemeFD.Dispose()
         End With
 
         Package_Author = Nothing

@@ -27,7 +27,7 @@ Partial Public Class ConfigurationMain
                 If FileIO.FileSystem.DirectoryExists("C:\Users\All Users\Pelronor\" & Program & "\Themes") = True Then
                     .InitialDirectory = "C:\Users\All Users\Pelronor\" & Program & "\Themes"
                 Else
-                    .InitialDirectory = CStr(0)
+                    .InitialDirectory = String.Empty
                 End If
                 .Title = Program & " - Locate Theme"
             End With
@@ -82,12 +82,12 @@ Partial Public Class ConfigurationMain
                             ' Theme, Author, Application and Required must be present. The
                             ' remaining fields are optional.
                             If Not .IsThemeNull And Not .IsAuthorNull And Not .IsApplicationNull And Not .IsRequiredNull Then
-                                If .Application = Program And (.Required <= Program_Version) Then
+                                If .Application = Program And (New Version(.Required) <= New Version(Program_Version)) Then
                                     Dim iResponse As String = "Theme Name: " & .Theme & vbCrLf & _
                                                               "Author: " & .Author & vbCrLf & _
                                                               "Application: " & .Application & vbCrLf & _
                                                               "Required Version: " & .Required & vbCrLf & _
-                                                              "Comment: " & .Comment & vbCrLf & vbCrLf
+                                                              "Comment: " & If(.IsCommentNull, String.Empty, .Comment) & vbCrLf & vbCrLf
                                     Dim ResultButton As DialogResult = MessageBox.Show(iResponse, Program & " - Install Theme", MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
                                     If ResultButton = Windows.Forms.DialogResult.OK Then
                                         ' Each optional field is written only when present. An
@@ -110,9 +110,9 @@ Partial Public Class ConfigurationMain
                                         If Not .IsDescriptionNull Then
                                             Registry.SetValue(Prog_Config_RegSTR, "Description", .Description, RegistryValueKind.DWord)
                                         End If
-                                        If .Application = Program And (.Required <= Program_Version) Then
+                                        If .Application = Program And (New Version(.Required) <= New Version(Program_Version)) Then
                                             ' These extra values apply only to this program, and
-                                            ' Program_Version is again compared as a string.
+                                            ' here Program_Version is compared as a string.
                                             If Program = "Wallpaper Switcher" And (Program_Version >= "1.1.0.0") Then
                                                 If Not .IsConfig_BackNull Then
                                                     ' The Binary kind expects the column value to be a

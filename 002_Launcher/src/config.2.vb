@@ -154,7 +154,7 @@ Partial Public Class config
         If Text_Clr.ToArgb = 0 Then Text_Clr = Color.FromArgb(64, 64, 64)
         ' On a single-line If, both statements after the colon are conditional, so the pen is
         ' rebuilt only when the colour was replaced.
-        If HorLine_Clr.ToArgb = 0 Then HorLine_Clr = Color.Gainsboro : HorLine_Pen = New Pen(HorLine_Clr, 1)
+        If HorLine_Clr.ToArgb = 0 Then HorLine_Clr = Color.Gainsboro : HorLine_Pen.Dispose() : HorLine_Pen = New Pen(HorLine_Clr, 1)
         If Description_Clr.ToArgb = 0 Then Description_Clr = Color.DimGray
         If Program = "Milestone Archiver" Then
             If Program_Version >= "2.0.0.0" Then
@@ -162,17 +162,17 @@ Partial Public Class config
                 Text_Clr = Color.Goldenrod
                 HorLine_Clr = Color.Goldenrod
                 Description_Clr = Color.Goldenrod
-                HorLine_Pen = New Pen(HorLine_Clr, 1)
+                HorLine_Pen.Dispose() : HorLine_Pen = New Pen(HorLine_Clr, 1)
             End If
         ElseIf Program = "vFlash Card" Then
             Select Case Program_Version.Replace(".", "")
                 Case 2000
                     HorLine_Clr = Color.FromArgb(117, 126, 131)
-                    HorLine_Pen = New Pen(HorLine_Clr, 1)
+                    HorLine_Pen.Dispose() : HorLine_Pen = New Pen(HorLine_Clr, 1)
                     LButtons_Clr = Color.FromArgb(117, 126, 131)
                     Text_Clr = Color.FromArgb(117, 126, 131)
                     Description_Clr = Color.FromArgb(117, 126, 131)
-                    HorLine_Pen = New Pen(HorLine_Clr, 1)
+                    HorLine_Pen.Dispose() : HorLine_Pen = New Pen(HorLine_Clr, 1)
             End Select
         End If
     End Sub

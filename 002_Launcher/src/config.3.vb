@@ -127,7 +127,7 @@ Partial Public Class config
                     If FileIO.FileSystem.DirectoryExists("C:\Users\All Users\Pelronor\" + Program) Then
                         .InitialDirectory = "C:\Users\All Users\Pelronor\" + Program
                     Else
-                        .InitialDirectory = CStr(0)
+                        .InitialDirectory = String.Empty
                     End If
                 End With
                 If Config_BackDOI.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -166,7 +166,7 @@ Partial Public Class config
                     If FileIO.FileSystem.DirectoryExists("C:\Users\All Users\Pelronor\" + Program) Then
                         .InitialDirectory = "C:\Users\All Users\Pelronor\" + Program
                     Else
-                        .InitialDirectory = CStr(0)
+                        .InitialDirectory = String.Empty
                     End If
                 End With
                 If Main_BackDOI.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -260,6 +260,7 @@ Partial Public Class config
                     ' The pen is rebuilt from the dialog colour, so the next paint uses the new
                     ' line colour.
                     HorLine_Clr = HorLine_ClrDOI.Color
+                    If Not HorLine_Pen Is Nothing Then HorLine_Pen.Dispose()
                     HorLine_Pen = New Pen(HorLine_Clr, 1)
                     HorLine_ClrDOI.Dispose()
                     ' Calling the base OnPaint raises Paint on a fresh Graphics over the 469 by
@@ -382,6 +383,7 @@ Partial Public Class config
                 On Error Resume Next
                 CustOptions_DeleteValue("HorLine")
                 HorLine_Clr = Color.Gainsboro
+                If Not HorLine_Pen Is Nothing Then HorLine_Pen.Dispose()
                 HorLine_Pen = New Pen(HorLine_Clr, 1)
                 Dim graphics As Graphics = Me.CreateGraphics()
                 Dim rectangle As New Rectangle(0, 0, 469, 174)
