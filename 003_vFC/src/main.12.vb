@@ -243,6 +243,7 @@ Partial Public Class main
                 Next
                 ST_GetStat(-1, True)
             Else
+                ST_ViewList.Items.Clear()
                 Console.WriteLine("TestSlot - Stat = Null")
             End If
 

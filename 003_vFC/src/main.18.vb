@@ -154,12 +154,10 @@ Partial Public Class main
                 TriState.True, TriState.UseDefault, TriState.UseDefault), _
                 QPD As String = IE_DateDP.Value.ToString(), QPDE As String = IE_DescTX.Text
 
-            ' The default text is used as a regex pattern, unanchored and case-insensitive, with
-            ' ^$ added as an alternative. A name or category that is empty, or that contains the
-            ' default text anywhere, is rejected. Characters in the defaults that have regex
-            ' meaning act as pattern syntax.
-            If Not Regex.IsMatch(QPN, IE_NameTX_Def & "|^$", RegexOptions.IgnoreCase) And _
-                Not Regex.IsMatch(QPC, IE_CateTX_Def & "|^$", RegexOptions.IgnoreCase) Then
+            ' The whole text is compared with the default. A name or category that is empty, or
+            ' that is still exactly its default text, is rejected.
+            If Not (QPN = IE_NameTX_Def Or QPN = "") And _
+                Not (QPC = IE_CateTX_Def Or QPC = "") Then
                 Using QPSave As SaveFileDialog = New SaveFileDialog()
                     With QPSave
                         .Title = "Export Question Pack"
@@ -167,10 +165,10 @@ Partial Public Class main
                         If (.ShowDialog() = DialogResult.OK) Then
                             ' Author and description may stay blank or at their defaults. They are
                             ' replaced only after the user has confirmed a file name.
-                            If Regex.IsMatch(QPA, IE_AuthTX_Def & "|^$", RegexOptions.IgnoreCase) Then
+                            If QPA = IE_AuthTX_Def Or QPA = "" Then
                                 QPA = "Anonymous"
                             End If
-                            If Regex.IsMatch(QPDE, IE_DescTX_Def & "|^$", RegexOptions.IgnoreCase) Then
+                            If QPDE = IE_DescTX_Def Or QPDE = "" Then
                                 QPDE = "No description..."
                             End If
                             With TestSlot

@@ -332,7 +332,7 @@ Partial Public Class main
 
     Private Sub Control_HideCaret(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
-            HideCaret(CType(CType(System.IntPtr.Zero, System.Int32), System.Boolean))
+            HideCaret(System.IntPtr.Zero)
         Catch ex As Exception
             Console.WriteLine(ex.ToString)
         End Try

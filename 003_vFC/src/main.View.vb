@@ -19,10 +19,10 @@ Partial Public Class main
     End Property
 
     ''' <summary>
-    ''' user32's HideCaret; Control_HideCaret (Option Strict On) passes the null window as False.
+    ''' user32's HideCaret; Control_HideCaret passes the null window.
     ''' Mono has no user32: the call throws and Control_HideCaret logs it.
     ''' </summary>
-    Private Declare Function HideCaret Lib "user32" (ByVal hWnd As Boolean) As Boolean
+    Private Declare Function HideCaret Lib "user32" (ByVal hWnd As IntPtr) As Boolean
 
     Private _currentViewPanel As ViewButton
     ''' <summary>
