@@ -21,6 +21,19 @@ Public Class CompressionTests
         Compression.GZip_DecompressFile(Target & ".none", Target)
         Assert.False(File.Exists(Target))
     End Sub
+
+    <Fact>
+    Public Sub SharedSourceDecompressesAndCorruptSourceThrows()
+        Dim Source As String = Path.GetTempFileName, Packed As String = Path.GetTempFileName, Unpacked As String = Path.GetTempFileName
+        File.WriteAllText(Source, "answer")
+        Compression.GZip_CompressFile(Source, Packed)
+        Using Reader As New FileStream(Packed, FileMode.Open, FileAccess.Read, FileShare.Read)
+            Compression.GZip_DecompressFile(Packed, Unpacked)
+        End Using
+        Assert.Equal("answer", File.ReadAllText(Unpacked))
+        File.WriteAllText(Source, "not a gzip file")
+        Assert.ThrowsAny(Of Exception)(Sub() Compression.GZip_DecompressFile(Source, Unpacked))
+    End Sub
 End Class
 
 Public Class EncryptionTests
@@ -136,6 +149,26 @@ Public Class ControlTests
             Hover.Point()
             Plain.Point()
         End Using
+    End Sub
+
+    Private Class MovedImage
+        Inherits HoverImage
+        Public Sub Move()
+            WndProc(Message.Create(Handle, &H200, IntPtr.Zero, IntPtr.Zero))
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub FailingHandlerRunsOnce()
+        Dim Runs As Integer
+        Using Image As New MovedImage
+            AddHandler Image.MouseMove, Sub()
+                                            Runs += 1
+                                            Throw New InvalidOperationException
+                                        End Sub
+            Assert.Throws(Of InvalidOperationException)(AddressOf Image.Move)
+        End Using
+        Assert.Equal(1, Runs)
     End Sub
 
     <Fact>
