@@ -336,6 +336,9 @@ Public Class ConfigurationTests
                                     End Sub, Cancel, Proceed, Theme)
         Dim Saved As XElement = XDocument.Load(Theme).Root.Element("Pelronor_Theme_Table")
         Assert.Equal({"Launcher", "Grey", "Me", CStr(Color.Gray.ToArgb)}, {Saved.Element("Application").Value, Saved.Element("Theme").Value, Saved.Element("Author").Value, Saved.Element("Buttons").Value})
+        ' A theme without its optional comment installs too.
+        Saved.Element("Comment").Remove()
+        Saved.Document.Save(Theme)
         File.WriteAllText(Older, "<Root><Application>Launcher</Application><Required>1.0.0.0</Required><Theme>Blue</Theme><Author>Me</Author><Comment>Older format</Comment>" &
                           "<Icon>Ico2</Icon><Buttons>-16776961</Buttons><Config>-1</Config><Text>-16777216</Text><HorLine>-1</HorLine><Description>-1</Description></Root>")
         Running("Launcher", Sub()
