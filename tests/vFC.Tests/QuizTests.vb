@@ -140,6 +140,7 @@ Public Class QuizTests
         Assert.Equal("Capital of France?", Form.TS_QuesLB.Text)
         Assert.Equal({"Are you sure you wish to quit? All progress will be lost."}, Dialogs.Answering(DialogResult.Cancel, Sub() Click(Button(Form, "exit"))))
         Assert.True(Form.TS_Started)
+        Assert.True(Form.TS_AnswTX.Enabled)
         Dialogs.Answering(DialogResult.OK, Sub() Click(Button(Form, "exit")))
         Assert.False(Form.TS_Started)
         Assert.Equal("", Form.TS_QuesLB.Text)
