@@ -465,7 +465,7 @@ Bill:
             On Error Resume Next
             ' A zero handle makes HideCaret act on the caret owned by a window of the calling
             ' thread.
-            HideCaret(CInt(IntPtr.Zero))
+            HideCaret(IntPtr.Zero)
         End Sub
 #End Region
 
