@@ -58,7 +58,7 @@ Public Class WindowsMessageHelper
     End Function
 
     ''' <summary>
-    ''' Each id is 0 until WindowsMessageHelperq registers it.
+    ''' Each id is 0 until RegisterMessages registers it.
     ''' </summary>
     Public del As Integer
     Public f As Integer
@@ -71,7 +71,7 @@ Public Class WindowsMessageHelper
     ''' This is not a constructor and must be called explicitly. arg_hc is registered under
     ''' "main.arg_ha", and the receiver must register that same string.
     ''' </summary>
-    Public Sub WindowsMessageHelperq()
+    Public Sub RegisterMessages()
         del = RegisterWindowMessage("Form1.del")
         f = RegisterWindowMessage("Form1.f")
         arg_la = RegisterWindowMessage("main.arg_la")
