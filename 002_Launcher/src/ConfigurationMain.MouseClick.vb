@@ -116,29 +116,29 @@ Partial Public Class ConfigurationMain
                             ' : 00", "Slot : 01" and "Slot : 02". A slot numbered past the count
                             ' is never listed.
                             Using ArchKey As RegistryKey = Registry.CurrentUser.OpenSubKey(KPath, False)
-                            For i = 0 To If(ArchKey Is Nothing, 0, ArchKey.SubKeyCount) - 1
-                                ' Pads to two digits, so 7 becomes "Slot : 07" and 12 stays "Slot
-                                ' : 12". From 100 upward the name has three digits.
-                                If (i < 10) Then
-                                    KSTR = "Slot : 0" & i 'Add leading zero to number.
+                                For i = 0 To If(ArchKey Is Nothing, 0, ArchKey.SubKeyCount) - 1
+                                    ' Pads to two digits, so 7 becomes "Slot : 07" and 12 stays "Slot
+                                    ' : 12". From 100 upward the name has three digits.
+                                    If (i < 10) Then
+                                        KSTR = "Slot : 0" & i 'Add leading zero to number.
 
-                                Else
-                                    KSTR = "Slot : " & i
+                                    Else
+                                        KSTR = "Slot : " & i
 
-                                End If
-
-                                If (main.KeyExists(KPath, KSTR) = True) Then 'Check if the profile exists.
-
-                                    ' A slot is listed only when its unnamed default value is
-                                    ' exactly "[Occupied]". Any other text, or no value, leaves it
-                                    ' out.
-                                    If (Registry.GetValue("HKEY_CURRENT_USER\" & KPath & KSTR, "", Nothing) = "[Occupied]") Then 'Listbox if the profile is availbable.
-                                        .Items.Add(KSTR)
                                     End If
 
-                                End If
+                                    If (main.KeyExists(KPath, KSTR) = True) Then 'Check if the profile exists.
 
-                            Next
+                                        ' A slot is listed only when its unnamed default value is
+                                        ' exactly "[Occupied]". Any other text, or no value, leaves it
+                                        ' out.
+                                        If (Registry.GetValue("HKEY_CURRENT_USER\" & KPath & KSTR, "", Nothing) = "[Occupied]") Then 'Listbox if the profile is availbable.
+                                            .Items.Add(KSTR)
+                                        End If
+
+                                    End If
+
+                                Next
                             End Using
 
                             'Check if the listbox selection is present.

@@ -101,44 +101,44 @@ LD:
             Static _UACShieldSmall As Bitmap = Nothing
             If _UACShieldSmall Is Nothing Then
                 Using btnElevate As New Button
-                btnElevate.Text = " "
-                btnElevate.Size = New Size(50, 50)
-                Call VistaSecurity.AddShieldToButton(btnElevate)
-                Using btnImage As New Bitmap(50, 50)
-                'For Reasons I don't understand, you must call .Refresh() for DrawToBitmap() to work.
-                btnElevate.Refresh()
-                btnElevate.DrawToBitmap(btnImage, New Rectangle(0, 0, 50, 50))
-                'Find boundaries of shield (there is whitespace around shield in source image)
-                Dim left As Integer = 50
-                Dim right As Integer = 0
-                Dim top As Integer = 50
-                Dim bottom As Integer = 0
-                Dim Color As Color
-                ' The 4-pixel edge is skipped to avoid the button frame. In each row, pixels
-                ' matching column 4 become transparent and the rest widen the bounds.
-                For y As Integer = 4 To 45
-                    Color = btnImage.GetPixel(4, y)
-                    For x As Integer = 4 To 45
-                        If btnImage.GetPixel(x, y).Equals(Color) Then
-                            btnImage.SetPixel(x, y, System.Drawing.Color.Transparent)
-                        Else
-                            If top > y Then top = y
-                            If left > x Then left = x
-                            If bottom < y Then bottom = y
-                            If right < x Then right = x
-                        End If
-                    Next
-                Next
-                ' Bounds are inclusive, so left 17 and right 32 give a width of 16. If no pixel
-                ' differed, the width is -49, the Bitmap constructor throws, and Nothing is
-                ' returned.
-                Dim width As Integer = right - left + 1
-                Dim height As Integer = bottom - top + 1
-                _UACShieldSmall = New Bitmap(width, height)
-                Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(_UACShieldSmall)
-                g.DrawImage(btnImage, 0, 0, New Rectangle(left, top, width, height), System.Drawing.GraphicsUnit.Pixel)
-                End Using
-                End Using
+                    btnElevate.Text = " "
+                    btnElevate.Size = New Size(50, 50)
+                    Call VistaSecurity.AddShieldToButton(btnElevate)
+                    Using btnImage As New Bitmap(50, 50)
+                        'For Reasons I don't understand, you must call .Refresh() for DrawToBitmap() to work.
+                        btnElevate.Refresh()
+                        btnElevate.DrawToBitmap(btnImage, New Rectangle(0, 0, 50, 50))
+                        'Find boundaries of shield (there is whitespace around shield in source image)
+                        Dim left As Integer = 50
+                        Dim right As Integer = 0
+                        Dim top As Integer = 50
+                        Dim bottom As Integer = 0
+                        Dim Color As Color
+                        ' The 4-pixel edge is skipped to avoid the button frame. In each row, pixels
+                        ' matching column 4 become transparent and the rest widen the bounds.
+                        For y As Integer = 4 To 45
+                            Color = btnImage.GetPixel(4, y)
+                            For x As Integer = 4 To 45
+                                If btnImage.GetPixel(x, y).Equals(Color) Then
+                                    btnImage.SetPixel(x, y, System.Drawing.Color.Transparent)
+                                Else
+                                    If top > y Then top = y
+                                    If left > x Then left = x
+                                    If bottom < y Then bottom = y
+                                    If right < x Then right = x
+                                End If
+                            Next
+                        Next
+                        ' Bounds are inclusive, so left 17 and right 32 give a width of 16. If no pixel
+                        ' differed, the width is -49, the Bitmap constructor throws, and Nothing is
+                        ' returned.
+                        Dim width As Integer = right - left + 1
+                        Dim height As Integer = bottom - top + 1
+                        _UACShieldSmall = New Bitmap(width, height)
+                        Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(_UACShieldSmall)
+                            g.DrawImage(btnImage, 0, 0, New Rectangle(left, top, width, height), System.Drawing.GraphicsUnit.Pixel)
+                        End Using
+                    End Using
                 End Using
             End If
             Return _UACShieldSmall
