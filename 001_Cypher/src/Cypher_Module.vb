@@ -23,8 +23,9 @@ Public Module Cypher_Module
             PelronorFonts = New PrivateFontCollection
             Dim fontMemPointer As IntPtr = AllocCoTaskMem(My.Resources.Garuda.Length)
             Copy(My.Resources.Garuda, 0, fontMemPointer, My.Resources.Garuda.Length)
+            ' The memory is not freed: GDI+ reads the font from it for as long as a font built
+            ' from the collection is drawn.
             PelronorFonts.AddMemoryFont(fontMemPointer, My.Resources.Garuda.Length)
-            FreeCoTaskMem(fontMemPointer)
         Catch ex As Exception
 
         End Try

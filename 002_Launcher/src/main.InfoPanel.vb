@@ -391,11 +391,11 @@ Bill:
             Try
                 PelronorFonts = New Drawing.Text.PrivateFontCollection
                 ' AddMemoryFont takes a pointer, so the resource bytes are first copied into
-                ' unmanaged memory of the same length.
+                ' unmanaged memory of the same length. That memory is not freed: GDI+ reads the
+                ' font from it for as long as a font built from the collection is drawn.
                 Dim FontPTR As IntPtr = Marshal.AllocCoTaskMem(My.Resources.Eurosti.Length)
                 Marshal.Copy(My.Resources.Eurosti, 0, FontPTR, My.Resources.Eurosti.Length)
                 PelronorFonts.AddMemoryFont(FontPTR, My.Resources.Eurosti.Length)
-                Marshal.FreeCoTaskMem(FontPTR)
             Catch ex As Exception
             End Try
         End Sub
@@ -433,9 +433,9 @@ Bill:
                     ' This registers the font with GDI for this process. dv receives the number of
                     ' fonts added.
                     AddFontMemResourceEx(fontMemoryPointer, CType(fontData.Length, UInt32), IntPtr.Zero, dv)
+                    ' The memory stays allocated, as GDI+ reads the collection's font from it.
                     PelronorFonts.AddMemoryFont(fontMemoryPointer, CInt(FontSTRM.Length))
                     FontSTRM.Close()
-                    Marshal.FreeCoTaskMem(fontMemoryPointer)
                 End Using
             Catch ex As Exception
                 Console.WriteLine(ex.ToString)

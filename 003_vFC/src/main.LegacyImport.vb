@@ -456,8 +456,9 @@ Partial Public Class main
             Me.PelronorFonts = New System.Drawing.Text.PrivateFontCollection
             Dim data As IntPtr = Runtime.InteropServices.Marshal.AllocCoTaskMem(fontResource.Length())
             Runtime.InteropServices.Marshal.Copy(fontResource, 0, data, fontResource.Length())
+            ' The memory is not freed: GDI+ reads the font from it for as long as a font built
+            ' from the collection is drawn.
             Me.PelronorFonts.AddMemoryFont(data, fontResource.Length())
-            Runtime.InteropServices.Marshal.FreeCoTaskMem(data)
         Catch ex As Exception
         End Try
     End Sub
