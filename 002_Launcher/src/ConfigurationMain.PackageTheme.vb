@@ -411,23 +411,19 @@ Err_Handler:
         If (e.CloseReason = System.Windows.Forms.CloseReason.TaskManagerClosing) Or
         (e.CloseReason = System.Windows.Forms.CloseReason.WindowsShutDown) Then
         Else
-            'Confirm Window Closing
-            If Not (Package_Author = Nothing) Then
-                If Not (Package_Author = "Insert author name here." And Package_Theme = Nothing) Then
-                    If Not (Package_Theme = "Insert theme name here." And Package_Comment = Nothing) Then
-                        If Not (Package_Comment = "Insert author comments here.") Then
-                            ' OK discards the entered values. Any other answer sets e.Cancel and
-                            ' keeps the window open with its text.
-                            If (main.PresetMode_Text("Are you sure you want to cancel?", 0, Nothing) = System.Windows.Forms.DialogResult.OK) Then
-                                Package_Author = Nothing
-                                Package_Theme = Nothing
-                                Package_Comment = Nothing
-                            Else
-                                e.Cancel = True
-                                Exit Sub
-                            End If
-                        End If
-                    End If
+            'Confirm Window Closing, unless every box is empty or shows its placeholder
+            If Not ((Package_Author = Nothing Or Package_Author = "Insert author name here.") And
+                (Package_Theme = Nothing Or Package_Theme = "Insert theme name here.") And
+                (Package_Comment = Nothing Or Package_Comment = "Insert author comments here.")) Then
+                ' OK discards the entered values. Any other answer sets e.Cancel and
+                ' keeps the window open with its text.
+                If (main.PresetMode_Text("Are you sure you want to cancel?", 0, Nothing) = System.Windows.Forms.DialogResult.OK) Then
+                    Package_Author = Nothing
+                    Package_Theme = Nothing
+                    Package_Comment = Nothing
+                Else
+                    e.Cancel = True
+                    Exit Sub
                 End If
             End If
         End If

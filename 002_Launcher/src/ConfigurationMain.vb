@@ -108,13 +108,14 @@ Partial Public Class ConfigurationMain
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' InitializeComponent never assigns components, so it stays Nothing and only the base
-        ' Dispose does any work. The Finally block makes sure the base Dispose runs even if
-        ' components.Dispose throws.
+        ' InitializeComponent never assigns components, so it stays Nothing. The package window
+        ' is no control of this one, so it is disposed here, with this window. The Finally block
+        ' makes sure the base Dispose runs even if components.Dispose throws.
         Try
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing Then PackageThemeForm.Dispose()
         Finally
             ' The base Dispose also disposes every control added to Controls.
             MyBase.Dispose(disposing)

@@ -332,7 +332,7 @@ Ex:     Exit Sub
         If e.CloseReason = CloseReason.TaskManagerClosing = True Or e.CloseReason = CloseReason.WindowsShutDown Then
         Else
             With main
-                If Package_Author = Nothing Or (Package_Author = "Insert author name here." And Package_Theme = Nothing) Or (Package_Theme = "Insert theme name here." And Package_Comment = Nothing) Or (Package_Comment = "Insert author comments here.") Then
+                If (Package_Author = Nothing Or Package_Author = "Insert author name here.") And (Package_Theme = Nothing Or Package_Theme = "Insert theme name here.") And (Package_Comment = Nothing Or Package_Comment = "Insert author comments here.") Then
                 ElseIf .PresetMode_Text("Are you sure you want to cancel?", 0, Nothing) = DialogResult.OK Then
                     Package_Author = Nothing
                     Package_Theme = Nothing

@@ -324,16 +324,21 @@ Public Class ConfigurationTests
         Dim Theme As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "grey.et"), Older As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "older.et")
         File.Delete(Theme)
         Registry.SetValue(Settings & "Launcher\Config", "Buttons", Color.Gray.ToArgb)
-        Dim Cancel As Action(Of Form) = Sub(Package) CType(Package.Controls("CancelBTN"), Button).PerformClick()
+        ' Typed details with the author left untouched are confirmed before they go.
+        Dim Cancel As Action(Of Form) = Sub(Package)
+                                            Package.Controls("ThemeTXT").Text = "Grey"
+                                            Package.Controls("CommentTXT").Text = "Mine"
+                                            CType(Package.Controls("CancelBTN"), Button).PerformClick()
+                                        End Sub
         Dim Proceed As Action(Of Form) = Sub(Package)
                                              Package.Controls("ThemeTXT").Text = "Grey"
                                              Package.Controls("AuthorTXT").Text = "Me"
                                              CType(Package.Controls("OKBTN"), Button).PerformClick()
                                          End Sub
-        Configure(Form, "Launcher", Sub(Dialog)
-                                        Raise(Dialog.Controls("PackageBTN"), "OnMouseClick", Left)
-                                        Raise(Dialog.Controls("PackageBTN"), "OnMouseClick", Left)
-                                    End Sub, Cancel, Proceed, Theme)
+        Assert.Equal("Are you sure you want to cancel?", Configure(Form, "Launcher", Sub(Dialog)
+                                                                                Raise(Dialog.Controls("PackageBTN"), "OnMouseClick", Left)
+                                                                                Raise(Dialog.Controls("PackageBTN"), "OnMouseClick", Left)
+                                                                            End Sub, Cancel, DialogResult.OK, Proceed, Theme)(1))
         Dim Saved As XElement = XDocument.Load(Theme).Root.Element("Pelronor_Theme_Table")
         Assert.Equal({"Launcher", "Grey", "Me", CStr(Color.Gray.ToArgb)}, {Saved.Element("Application").Value, Saved.Element("Theme").Value, Saved.Element("Author").Value, Saved.Element("Buttons").Value})
         ' A theme without its optional comment installs too.
