@@ -335,8 +335,8 @@ Partial Public Class config
                 If Me.Controls.ContainsKey("UC25_Option_ListCB") Then
                     Dim Export_Options As System.Windows.Forms.CheckedListBox = CType(Me.Controls.Item("UC25_Option_ListCB"), System.Windows.Forms.CheckedListBox)
                     ' Export needs three things: the list filled for the converter (Tag "QCS"),
-                    ' the converter file present, and at least one selected item.
-                    If Me.Controls.Item("UC25_Option_ListCB").Tag = "QCS" AndAlso File.Exists(GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher", "Unit Converter", Nothing)) = True AndAlso Export_Options.SelectedItems.Count > 0 Then
+                    ' the converter file present, and at least one checked item.
+                    If Me.Controls.Item("UC25_Option_ListCB").Tag = "QCS" AndAlso File.Exists(GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor\Launcher", "Unit Converter", Nothing)) = True AndAlso Export_Options.CheckedItems.Count > 0 Then
                         Try
                             Dim Trues As Integer = 0
                             For Value As Integer = 0 To Export_Options.Items.Count - 1 'Value is for items.
