@@ -385,7 +385,7 @@ Partial Public Class main
             Exit Sub
         End If
 
-        If URL.EndsWith(".exe") And VerNo.Text >= LatestVerNo.Text Then
+        If URL.EndsWith(".exe") And New System.Version(VerNo.Text) >= New System.Version(LatestVerNo.Text) Then
             PresetMode_Text("303", 3, "Latest version already installed.")
 
         Else

@@ -117,6 +117,8 @@ Public Class DemandTests
         Raise(Form.Demand_InfoTab, "OnMouseUp", Left)
         Dim Product As String = Path.Combine(Desktop, "launcher1.2.exe")
         Dim Before As Process() = Running(Product)
+        ' Versions are compared by their numbers.
+        Form.VerNo.Text = "1.9.0.0" : Form.LatestVerNo.Text = "1.10.0.0"
         Assert.Equal({"Are you sure you want to download this application?", "Would you like to run Launcher? Other " & vbNewLine & "Pelronor applications will be forced to closed."}, Dialogs.Answering(DialogResult.OK, Sub() Raise(Form.InfoPanel.Controls("DownloadProduct"), "OnClick", Left)))
         Assert.Equal(File.ReadAllBytes(Path.Combine(Site, "updates.example/launcher/launcher1.2.exe")), File.ReadAllBytes(Product))
         Dim Run As Process() = Started(Product, Before)
