@@ -22,15 +22,14 @@ Public Class vFC_Pulse : Inherits Control
         End Get
         Set(ByVal value As Color)
             Background = value
-            ' BackgroundColor must be set before the first paint, because drawBrush stays Nothing
-            ' until then and OnPaint fills with it.
+            ' Until BackgroundColor is set, OnPaint fills with the default, empty colour.
             If drawBrush IsNot Nothing Then drawBrush.Dispose()
             drawBrush = New SolidBrush(Background)
             Me.Refresh()
         End Set
     End Property
 
-    Private drawBrush As SolidBrush
+    Private drawBrush As New SolidBrush(Color.Empty)
     Private fadeTimer As New System.Windows.Forms.Timer
 
     Public Sub New()

@@ -29,5 +29,10 @@ Public Class ViewTests
         Assert.Equal(48, QAPanel.Left)
         DoubleClick(Column)
         Assert.Equal(145, QAPanel.Left)
+
+        ' A view button paints before its colour has ever been set.
+        Using Plain As New vFC.vFC_Pulse With {.Size = New Size(10, 10)}, Picture As New Bitmap(10, 10)
+            Plain.DrawToBitmap(Picture, Plain.ClientRectangle)
+        End Using
     End Sub
 End Class
