@@ -146,13 +146,13 @@ Partial Public Class main
         Try
             IE_Import_QuestionPack(Nothing) = False
             ' The version keeps one decimal and a leading digit, e.g. 2 becomes "2.0" and 0.5
-            ' stays "0.5". The date is written in the current culture's default format, and
-            ' IE_ImPreview reads it back with Date.Parse.
+            ' stays "0.5". The date is written in the sortable ISO format, which IE_ImPreview
+            ' reads back with Date.Parse under any culture.
             Dim QPN As String = IE_NameTX.Text, QPA As String = IE_AuthTX.Text, _
                 QPC As String = IE_CateTX.Text, _
                 QPV As String = FormatNumber(IE_VersNU.Value.ToString(), 1, _
                 TriState.True, TriState.UseDefault, TriState.UseDefault), _
-                QPD As String = IE_DateDP.Value.ToString(), QPDE As String = IE_DescTX.Text
+                QPD As String = IE_DateDP.Value.ToString("s"), QPDE As String = IE_DescTX.Text
 
             ' The whole text is compared with the default. A name or category that is empty, or
             ' that is still exactly its default text, is rejected.
@@ -262,7 +262,6 @@ Partial Public Class main
                                     End With
                                 End If
 
-                                Call NewSC.Save(QPSave.FileName & "5")
                                 ' Encrypts the edited copy.
                                 Call Microsoft.VisualBasic.FileIO.FileSystem.WriteAllText(QPSave.FileName, _
                                     EF_Encrypt_1000(NewSC.ToString(), EPF_EncryptPASS_1000, EPF_EncryptSALT_1000, 128) & "_1000", False)

@@ -175,7 +175,15 @@ Public Class ProfileTests
 
         Part(Form, "IE_NameTX").Text = "Capitals" : Part(Form, "IE_CateTX").Text = "Geography"
         DirectCast(Part(Form, "IE_VersNU"), NumericUpDown).Value = 1.5D
+        DirectCast(Part(Form, "IE_DateDP"), DateTimePicker).Value = New Date(2024, 3, 1)
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        File.Delete(Target & "5")
         Replying(Sub() Click(Part(Form, "IE_QPExBT")), Choosing(Target))
+        ' The pack alone is written, and its date reads back under another culture.
+        Assert.False(File.Exists(Target & "5"))
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Replying(Sub() Click(Part(Form, "IE_ImQPBT")), Choosing(Target))
+        Assert.Equal("01.03.24", Part(Form, "IE_IDateTX").Text)
         Dim Pack As XDocument = Decrypted(Form, Target)
         Dim Details = Pack.Root.Element("Spec_0")
         Assert.Equal({"Capitals", "Anonymous", "Geography", "1.5", "No description..."}, {"name", "auth", "cate", "vers", "desc"}.Select(Function(Name) Details.Element(Name).Value))
