@@ -260,11 +260,10 @@ Partial Public Class main
                                         prsr.SetDelimiters("|")
                                         While Not prsr.EndOfData
                                             For Each currentField As String In prsr.ReadFields()
-                                                ' Each accepted answer is used as a regular
-                                                ' expression anchored at both ends, so characters
-                                                ' such as ".", "*" or "(" in it act as pattern
-                                                ' syntax, not literal text.
-                                                If Regex.IsMatch(TS_Answ, "^" & currentField & "$", regopt) = True Then
+                                                ' Each accepted answer is matched whole, as literal
+                                                ' text, so characters such as ".", "+" or "(" in it
+                                                ' stand for themselves.
+                                                If Regex.IsMatch(TS_Answ, "^" & Regex.Escape(currentField) & "$", regopt) = True Then
                                                     ' The Boolean is stored in a String array and
                                                     ' becomes "True" or "False", which is what
                                                     ' TS_StatReport compares against. If the answer list

@@ -15,7 +15,7 @@ Public Class QuizTests
         End Using
         Doc.Root.Element("Ques").SetAttributeValue("shuf", Shuffle)
         Dim Items As XElement() = Doc.Root.Element("Ques").Elements.ToArray
-        Items(0).Element("acan").Value = "paris\, France,Lutetia"
+        Items(0).Element("acan").Value = "paris\, France (F.),Lutetia"
         Items(1).SetAttributeValue("type", 2)
         Items(2).SetAttributeValue("type", 1)
         Items(2).Element("img").SetAttributeValue("src", Convert.ToBase64String(Picture.ToArray))
@@ -89,9 +89,9 @@ Public Class QuizTests
         Assert.True(Panel.Visible AndAlso Panel.Enabled)
         Click(DirectCast(Form.TS_AnswBT, Label))
         Assert.Equal("Capital of France?", Form.TS_QuesLB.Text)
-        ' An acceptable answer, in another case; False to a true statement; a wrong colour; the
-        ' follow-on pair; the case-sensitive symbol in lower case.
-        For Each Reply As String In {"PARIS, france", "False", "Blue", "tic", "tac"}
+        ' An acceptable answer, in another case and with brackets and a dot; False to a true
+        ' statement; a wrong colour; the follow-on pair; the case-sensitive symbol in lower case.
+        For Each Reply As String In {"PARIS, france (f.)", "False", "Blue", "tic", "tac"}
             Answer(Form, Reply)
         Next
         Dim Summary = Dialogs.Answering(DialogResult.Cancel, Sub() Answer(Form, "au"))
