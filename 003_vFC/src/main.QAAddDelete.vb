@@ -96,7 +96,7 @@ Partial Public Class main
                                     ' The placeholder is used as a case-insensitive pattern, so
                                     ' placeholder text in any case is treated like an empty field.
                                     If Regex.IsMatch(QA_AcAnLB.Text, PlaceholderAccetableAnswer, RegexOptions.IgnoreCase) Or QA_AcAnLB.Text = "" Then
-                                        If Not Regex.IsMatch(.Element("acan").Value.ToString(), "", RegexOptions.IgnoreCase) Then
+                                        If Not Regex.IsMatch(.Element("acan").Value.ToString(), "^$", RegexOptions.IgnoreCase) Then
                                             Console.WriteLine("isModified - Acceptable Answers Modified")
                                             Return True
                                         End If

@@ -98,6 +98,11 @@ Public Class QATests
         Type("QA_AcAnLB", "four")
         Click(Part("QA_Save"))
         Assert.Equal("four", Saved(1).Element("acan").Value)
+        ' Acceptable answers cleared to their placeholder are a change, saved (autosave) when
+        ' another is picked.
+        Type("QA_AcAnLB", "Insert Acceptable Answers Here")
+        Pick(2)
+        Assert.Equal("", Saved(1).Element("acan").Value)
         Form.HardReload()
         Assert.Equal({"Two plus two?", "Four"}, {Rows(1).Text, Rows(1).SubItems(2).Text})
         Assert.Equal("Capital of France?", Saved(0).Element("ques").Value)
